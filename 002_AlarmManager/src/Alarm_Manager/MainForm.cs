@@ -324,12 +324,12 @@ namespace Alarm_Manager
 			CheckNextAlarm(true);
 			KeyDown += new System.Windows.Forms.KeyEventHandler(MainForm_KeyDown);
 			// In alarming mode the main form only loads the settings. The modal dialog blocks
-			// until it is dismissed, and then the main form closes.
+			// until it is dismissed, and then the main form closes once its message loop runs.
 			if (alarming)
 			{
 				AlarmingForm af = new AlarmingForm();
 				af.ShowDialog();
-				this.Close();
+				this.BeginInvoke(new MethodInvoker(this.Close));
 			}
 		}
 
@@ -345,7 +345,7 @@ namespace Alarm_Manager
 		{
 			if (form.Width > 200)
 			{
-				ControlCollection cc = form.Controls;
+				Control.ControlCollection cc = form.Controls;
 				foreach (Control c in cc)
 				{
 					double x, y;
@@ -474,11 +474,11 @@ namespace Alarm_Manager
 		//Save to file
 		private string RunningFolder()
 		{
-			// Upper-casing lets the replace match the executable name in any case. For example,
-			// "\Program Files\Alarm Manager\Alarm Manager.exe" becomes "\PROGRAM FILES\ALARM
-			// MANAGER\", and that trailing backslash is where callers append "alarms.cfg".
-			string path = System.Reflection.Assembly.GetCallingAssembly().GetModules(false)[0].FullyQualifiedName.ToUpper();	
-			return path.Replace(@"ALARM MANAGER.EXE", "");
+			// The executable's name is matched in any case and the folder keeps its own. For
+			// example, "\Program Files\Alarm Manager\Alarm Manager.exe" becomes "\Program
+			// Files\Alarm Manager\", and that trailing backslash is where callers append "alarms.cfg".
+			string path = System.Reflection.Assembly.GetCallingAssembly().GetModules(false)[0].FullyQualifiedName;	
+			return System.Text.RegularExpressions.Regex.Replace(path, @"ALARM MANAGER\.EXE", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
 		}
 
 		/// <summary>
@@ -700,7 +700,7 @@ namespace Alarm_Manager
 		/// </summary>
 		private void menu_clear_alarms_Click(object sender, System.EventArgs e)
 		{
-			string path = System.Reflection.Assembly.GetCallingAssembly().GetModules(false)[0].FullyQualifiedName;	
+			string path = System.Reflection.Assembly.GetExecutingAssembly().GetModules(false)[0].FullyQualifiedName;	
 
 			//Clear alarm at time specified
 			PoomRunAppAtTime.__CeClearRunAppAtTime(@"\Program Files\Alarm Manager\Alarm Manager.Exe");
