@@ -7,6 +7,7 @@ TESTS = 001_SignTool/tests/bin/Debug/net48/SignTool.Tests.dll \
 build:
 	gcc -shared -fPIC -o stubs/libcoredll.so stubs/coredll.c
 	gcc -shared -fPIC -o stubs/libPocketOutlook.so stubs/PocketOutlook.c
+	gcc -shared -fPIC -o stubs/libkernel32.so stubs/kernel32.c
 	dotnet build Programs.slnx
 
 test: build

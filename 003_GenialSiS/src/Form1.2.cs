@@ -5,7 +5,6 @@ using Microsoft.VisualBasic.CompilerServices;
 
 namespace GenialSiS
 {
-	[DesignerGenerated]
 	public partial class Form1 : Form
 	{
 		internal virtual Button Button1 { [DebuggerNonUserCode] get { return _Button1; } [MethodImpl(MethodImplOptions.Synchronized), DebuggerNonUserCode] set { if (_Button1 != null) _Button1.Click -= Button1_Click; _Button1 = value; if (_Button1 != null) _Button1.Click += Button1_Click; } }
