@@ -3,6 +3,9 @@
 XUNIT = $(HOME)/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe
 TESTS = 001_SignTool/tests/bin/Debug/net48/SignTool.Tests.dll \
 	002_AlarmManager/tests/bin/Debug/net48/AlarmManager.Tests.dll
+# GenialSiS keeps its files beside the program that runs it: its tests run from a copy of the
+# runner in their own folder, where GenialSiS.exe and lang/ are.
+GENIALSIS = 003_GenialSiS/tests/bin/Debug/net48/xunit.console.exe 003_GenialSiS/tests/bin/Debug/net48/GenialSiS.Tests.dll
 
 build:
 	gcc -shared -fPIC -o stubs/libcoredll.so stubs/coredll.c
@@ -11,6 +14,8 @@ build:
 	dotnet build Programs.slnx
 
 test: build
-	MONO_IOMAP=all LD_LIBRARY_PATH=$(CURDIR)/stubs xvfb-run -a mono $(XUNIT) $(TESTS) -parallel none -noshadow
+	MONO_IOMAP=all LD_LIBRARY_PATH=$(CURDIR)/stubs PATH=$(CURDIR)/stubs:$$PATH xvfb-run -a sh -c '\
+	  mono $(XUNIT) $(TESTS) -parallel none -noshadow; first=$$?; \
+	  mono $(GENIALSIS) -parallel none -noshadow && exit $$first'
 
 .PHONY: build test

@@ -24,7 +24,7 @@ public class Ui
         var thread = new Thread(() => { try { body(); } catch (Exception ex) { failed = ex; } });
         thread.SetApartmentState(ApartmentState.STA);
         thread.Start();
-        if (!thread.Join(120000)) throw new TimeoutException("the test's windows did not close");
+        if (!thread.Join(60000)) throw new TimeoutException("the test's windows did not close");
         if (failed != null) throw new Exception(failed.ToString());
     }
 
@@ -60,13 +60,17 @@ public class Ui
         return f => { Messages.Add((string)Field(f, "msgbox_text")); f.DialogResult = result; };
     }
 
-    /// <summary>Types names into a file dialog's name box and presses its Open or Save button.</summary>
-    public static Action<Form> Choose(string names)
+    /// <summary>Types each of names in turn into a file dialog's name box and presses its Open or
+    /// Save button: a folder's path opens the folder, "a" "b" chooses two of its files.</summary>
+    public static Action<Form> Choose(params string[] names)
     {
         return f =>
         {
-            Descendants(f).OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = names;
-            Descendants(f).OfType<Button>().First(b => b.Text.Contains("Open") || b.Text.Contains("Save")).PerformClick();
+            foreach (var name in names)
+            {
+                Descendants(f).OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = name;
+                Descendants(f).OfType<Button>().First(b => b.Text.Contains("Open") || b.Text.Contains("Save")).PerformClick();
+            }
         };
     }
 

@@ -665,12 +665,12 @@ namespace GenialSiS
 				myProcess.StartInfo.WorkingDirectory = exefolder;
 				
 				//verifichiamo se si tratta di un file .sis oppure sisx
-				countarray = nomefile.ToString().Split('\\').Length - 1;
+				countarray = nomefile.ToString().Split('\\', '/').Length - 1;
 				
-				variisis = nomefile.ToString().Split('\\');
+				variisis = nomefile.ToString().Split('\\', '/');
 				
 				if (Regex.Match(variisis[countarray].ToString(), "(\\.sis|\\.sisx)", RegexOptions.IgnoreCase).Success) {
-					partisis = Regex.Split(variisis[countarray].ToString(), "(\\.sis|\\.sisx)", RegexOptions.IgnoreCase);
+					partisis = Regex.Split(variisis[countarray].ToString(), "(\\.sisx|\\.sis)", RegexOptions.IgnoreCase);
 					
 					estensione = partisis[1].ToString();
 					
@@ -704,7 +704,7 @@ namespace GenialSiS
 					}
 					
 					//path and sistx file
-					variisis = nomefile.ToString().Split('\\');
+					variisis = nomefile.ToString().Split('\\', '/');
 					
 					//recompose path
 					percorso = "";
@@ -732,7 +732,7 @@ namespace GenialSiS
 					avvisivarii = CMD_Work.ReadLine();
 					risposta = myStreamReader.ReadToEnd();
 					
-					if (! myProcess.HasExited) {
+					if (! myProcess.WaitForExit(5000)) {
 						myProcess.Kill();
 					}
 					

@@ -81,16 +81,16 @@ namespace GenialSiS
                     {
                         errore = false;
 
-                        percorso = ListBox1.Items[k].ToString().Split('\\');
+                        percorso = ListBox1.Items[k].ToString().Split('\\', '/');
 
                         j = percorso.Length - 1;
-                        modelli = ListBox1.Items[k].ToString().Split('\\');
+                        modelli = ListBox1.Items[k].ToString().Split('\\', '/');
 
 
                         if (System.Text.RegularExpressions.Regex.Match(modelli[j].ToString(), @"(\.sis|\.sisx)", RegexOptions.IgnoreCase).Success == true)
                         { // e sis
-                            num = System.Text.RegularExpressions.Regex.Split(modelli[j].ToString(), @"(\.sis|\.sisx)", RegexOptions.IgnoreCase)[1];
-                            nomesis = System.Text.RegularExpressions.Regex.Split(modelli[j].ToString(), @"(\.sis|\.sisx)", RegexOptions.IgnoreCase)[0];
+                            num = System.Text.RegularExpressions.Regex.Split(modelli[j].ToString(), @"(\.sisx|\.sis)", RegexOptions.IgnoreCase)[1];
+                            nomesis = System.Text.RegularExpressions.Regex.Split(modelli[j].ToString(), @"(\.sisx|\.sis)", RegexOptions.IgnoreCase)[0];
                         }
                         else
                         { // non e sis
@@ -159,7 +159,7 @@ namespace GenialSiS
 
                         riga = sre.ReadLine();
                         output = r.ReadToEnd();
-                        if (!p.HasExited)
+                        if (!p.WaitForExit(5000))
                             p.Kill();
                         r.Close();
                         sre.Close();

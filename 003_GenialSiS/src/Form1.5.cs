@@ -117,11 +117,11 @@ namespace GenialSiS
 				outputReader = process.StandardOutput;
 				errorReader = process.StandardError;
 				
-				lastIndex = checked(ListBox1.Items[index].ToString().Split('\\').Length - 1);
-				pathParts = ListBox1.Items[index].ToString().Split('\\');
+				lastIndex = checked(ListBox1.Items[index].ToString().Split('\\', '/').Length - 1);
+				pathParts = ListBox1.Items[index].ToString().Split('\\', '/');
 				if (Regex.Match(Conversions.ToString(pathParts.GetValue(lastIndex)), "(\\.sis|\\.sisx)", RegexOptions.IgnoreCase).Success)
 				{
-					nameParts = Regex.Split(Conversions.ToString(pathParts.GetValue(lastIndex)), "(\\.sis|\\.sisx)", RegexOptions.IgnoreCase);
+					nameParts = Regex.Split(Conversions.ToString(pathParts.GetValue(lastIndex)), "(\\.sisx|\\.sis)", RegexOptions.IgnoreCase);
 					extension = Conversions.ToString(nameParts.GetValue(1));
 					fileName = Conversions.ToString(nameParts.GetValue(0));
 				}
@@ -154,7 +154,7 @@ namespace GenialSiS
 				}
 				
 				
-				folders = ListBox1.Items[index].ToString().Split('\\');
+				folders = ListBox1.Items[index].ToString().Split('\\', '/');
 				outputPath = "";
 				
 				int loopTo1 = checked(lastIndex - 1);
@@ -181,7 +181,7 @@ namespace GenialSiS
 				
 				output = outputReader.ReadToEnd();
 				
-				if (!(process.HasExited))
+				if (!(process.WaitForExit(5000)))
 					process.Kill();
 				
 				

@@ -155,7 +155,7 @@ namespace GenialSiS
             TabPage3.Padding = new Padding(3);
             TabPage3.Size = new Size(544, 300);
             TabPage3.TabIndex = 0;
-            TabPage3.Text = "Sign";
+            TabPage3.Text = "TabPage3";
             TabPage3.UseVisualStyleBackColor = true;
             // 
             // TabPage4
@@ -177,7 +177,7 @@ namespace GenialSiS
             TabPage4.Padding = new Padding(3);
             TabPage4.Size = new Size(544, 300);
             TabPage4.TabIndex = 1;
-            TabPage4.Text = "Certificate request";
+            TabPage4.Text = "TabPage4";
             TabPage4.UseVisualStyleBackColor = true;
             // 
             // TabPage1
@@ -191,7 +191,7 @@ namespace GenialSiS
             TabPage1.Padding = new Padding(3);
             TabPage1.Size = new Size(544, 300);
             TabPage1.TabIndex = 2;
-            TabPage1.Text = "Create profile";
+            TabPage1.Text = "TabPage1";
             TabPage1.UseVisualStyleBackColor = true;
             // 
             // TabPage5
@@ -211,7 +211,7 @@ namespace GenialSiS
             TabPage5.Padding = new Padding(3);
             TabPage5.Size = new Size(544, 300);
             TabPage5.TabIndex = 3;
-            TabPage5.Text = "Import";
+            TabPage5.Text = "TabPage5";
             TabPage5.UseVisualStyleBackColor = true;
             // 
             // TabPage6
@@ -236,7 +236,7 @@ namespace GenialSiS
             TabPage6.Padding = new Padding(3);
             TabPage6.Size = new Size(544, 300);
             TabPage6.TabIndex = 4;
-            TabPage6.Text = "Open Signed Online";
+            TabPage6.Text = "TabPage6";
             TabPage6.UseVisualStyleBackColor = true;
             // 
             // TabPage2
@@ -279,7 +279,7 @@ namespace GenialSiS
             TabPage2.Padding = new Padding(3);
             TabPage2.Size = new Size(544, 300);
             TabPage2.TabIndex = 5;
-            TabPage2.Text = "Options";
+            TabPage2.Text = "TabPage2";
             TabPage2.UseVisualStyleBackColor = true;
             // 
             // Label14
@@ -288,7 +288,7 @@ namespace GenialSiS
             Label14.Name = "Label14";
             Label14.Size = new Size(80, 16);
             Label14.TabIndex = 1;
-            Label14.Text = "Profile:";
+            Label14.Text = "Label14";
             // 
             // profili
             // 
@@ -313,7 +313,7 @@ namespace GenialSiS
             Button2.Name = "Button2";
             Button2.Size = new Size(120, 24);
             Button2.TabIndex = 4;
-            Button2.Text = "Add...";
+            Button2.Text = "Button2";
             Button2.UseVisualStyleBackColor = true;
             // 
             // Button6
@@ -322,7 +322,7 @@ namespace GenialSiS
             Button6.Name = "Button6";
             Button6.Size = new Size(120, 24);
             Button6.TabIndex = 5;
-            Button6.Text = "Remove";
+            Button6.Text = "Button6";
             Button6.UseVisualStyleBackColor = true;
             // 
             // Button7
@@ -331,7 +331,7 @@ namespace GenialSiS
             Button7.Name = "Button7";
             Button7.Size = new Size(120, 24);
             Button7.TabIndex = 6;
-            Button7.Text = "Clear all";
+            Button7.Text = "Button7";
             Button7.UseVisualStyleBackColor = true;
             // 
             // Button3
@@ -340,7 +340,7 @@ namespace GenialSiS
             Button3.Name = "Button3";
             Button3.Size = new Size(120, 28);
             Button3.TabIndex = 7;
-            Button3.Text = "Sign";
+            Button3.Text = "Button3";
             Button3.UseVisualStyleBackColor = true;
             // 
             // Button11
@@ -349,7 +349,7 @@ namespace GenialSiS
             Button11.Name = "Button11";
             Button11.Size = new Size(120, 28);
             Button11.TabIndex = 8;
-            Button11.Text = "Unsign";
+            Button11.Text = "Button11";
             Button11.UseVisualStyleBackColor = true;
             // 
             // Label13
@@ -358,7 +358,7 @@ namespace GenialSiS
             Label13.Name = "Label13";
             Label13.Size = new Size(532, 16);
             Label13.TabIndex = 9;
-            Label13.Text = "Add .sis and .sisx files, or drop them on the list.";
+            Label13.Text = "Label13";
             // 
             // Label4
             // 
@@ -366,7 +366,7 @@ namespace GenialSiS
             Label4.Name = "Label4";
             Label4.Size = new Size(80, 16);
             Label4.TabIndex = 10;
-            Label4.Text = "User:";
+            Label4.Text = "Label4";
             // 
             // TextBox2
             // 
@@ -381,7 +381,7 @@ namespace GenialSiS
             Label5.Name = "Label5";
             Label5.Size = new Size(80, 16);
             Label5.TabIndex = 12;
-            Label5.Text = "Password:";
+            Label5.Text = "Label5";
             // 
             // TextBox3
             // 
@@ -405,7 +405,7 @@ namespace GenialSiS
             Button13.Name = "Button13";
             Button13.Size = new Size(100, 24);
             Button13.TabIndex = 15;
-            Button13.Text = "Save user";
+            Button13.Text = "Button13";
             Button13.UseVisualStyleBackColor = true;
             // 
             // Button12
@@ -414,7 +414,7 @@ namespace GenialSiS
             Button12.Name = "Button12";
             Button12.Size = new Size(100, 24);
             Button12.TabIndex = 16;
-            Button12.Text = "Delete user";
+            Button12.Text = "Button12";
             Button12.UseVisualStyleBackColor = true;
             // 
             // Label31
@@ -423,7 +423,7 @@ namespace GenialSiS
             Label31.Name = "Label31";
             Label31.Size = new Size(80, 16);
             Label31.TabIndex = 17;
-            Label31.Text = "Profile:";
+            Label31.Text = "Label31";
             // 
             // profilix
             // 
@@ -446,7 +446,7 @@ namespace GenialSiS
             Button4.Name = "Button4";
             Button4.Size = new Size(100, 24);
             Button4.TabIndex = 20;
-            Button4.Text = "Request";
+            Button4.Text = "Button4";
             Button4.UseVisualStyleBackColor = true;
             // 
             // WebBrowser1
@@ -463,7 +463,7 @@ namespace GenialSiS
             Label1.Name = "Label1";
             Label1.Size = new Size(80, 16);
             Label1.TabIndex = 22;
-            Label1.Text = "IMEI:";
+            Label1.Text = "Label1";
             // 
             // str
             // 
@@ -478,7 +478,7 @@ namespace GenialSiS
             Button1.Name = "Button1";
             Button1.Size = new Size(120, 24);
             Button1.TabIndex = 24;
-            Button1.Text = "Create";
+            Button1.Text = "Button1";
             Button1.UseVisualStyleBackColor = true;
             // 
             // Label17
@@ -487,7 +487,7 @@ namespace GenialSiS
             Label17.Name = "Label17";
             Label17.Size = new Size(532, 60);
             Label17.TabIndex = 25;
-            Label17.Text = "A new key and a certificate request for this IMEI are made in a new profile.";
+            Label17.Text = "Label17";
             // 
             // Label2
             // 
@@ -495,7 +495,7 @@ namespace GenialSiS
             Label2.Name = "Label2";
             Label2.Size = new Size(110, 16);
             Label2.TabIndex = 26;
-            Label2.Text = "Key (.key):";
+            Label2.Text = "Label2";
             // 
             // key
             // 
@@ -510,7 +510,7 @@ namespace GenialSiS
             Button8.Name = "Button8";
             Button8.Size = new Size(40, 24);
             Button8.TabIndex = 28;
-            Button8.Text = "...";
+            Button8.Text = "Button8";
             Button8.UseVisualStyleBackColor = true;
             // 
             // Label6
@@ -519,7 +519,7 @@ namespace GenialSiS
             Label6.Name = "Label6";
             Label6.Size = new Size(110, 16);
             Label6.TabIndex = 29;
-            Label6.Text = "Certificate (.cer):";
+            Label6.Text = "Label6";
             // 
             // csr
             // 
@@ -534,7 +534,7 @@ namespace GenialSiS
             Button10.Name = "Button10";
             Button10.Size = new Size(40, 24);
             Button10.TabIndex = 31;
-            Button10.Text = "...";
+            Button10.Text = "Button10";
             Button10.UseVisualStyleBackColor = true;
             // 
             // Label15
@@ -543,7 +543,7 @@ namespace GenialSiS
             Label15.Name = "Label15";
             Label15.Size = new Size(110, 16);
             Label15.TabIndex = 32;
-            Label15.Text = "Key password:";
+            Label15.Text = "Label15";
             // 
             // pwdkey
             // 
@@ -558,7 +558,7 @@ namespace GenialSiS
             Button9.Name = "Button9";
             Button9.Size = new Size(150, 28);
             Button9.TabIndex = 34;
-            Button9.Text = "Import";
+            Button9.Text = "Button9";
             Button9.UseVisualStyleBackColor = true;
             // 
             // Label16
@@ -567,7 +567,7 @@ namespace GenialSiS
             Label16.Name = "Label16";
             Label16.Size = new Size(532, 32);
             Label16.TabIndex = 35;
-            Label16.Text = "The key and the certificate are copied into a new profile.";
+            Label16.Text = "Label16";
             // 
             // Label37
             // 
@@ -575,7 +575,7 @@ namespace GenialSiS
             Label37.Name = "Label37";
             Label37.Size = new Size(80, 16);
             Label37.TabIndex = 36;
-            Label37.Text = "IMEI:";
+            Label37.Text = "Label37";
             // 
             // imeios
             // 
@@ -590,7 +590,7 @@ namespace GenialSiS
             Label38.Name = "Label38";
             Label38.Size = new Size(80, 16);
             Label38.TabIndex = 38;
-            Label38.Text = "E-mail:";
+            Label38.Text = "Label38";
             // 
             // emailos
             // 
@@ -619,7 +619,7 @@ namespace GenialSiS
             Button19.Name = "Button19";
             Button19.Size = new Size(120, 24);
             Button19.TabIndex = 42;
-            Button19.Text = "Add...";
+            Button19.Text = "Button19";
             Button19.UseVisualStyleBackColor = true;
             // 
             // Button18
@@ -628,7 +628,7 @@ namespace GenialSiS
             Button18.Name = "Button18";
             Button18.Size = new Size(120, 24);
             Button18.TabIndex = 43;
-            Button18.Text = "Remove";
+            Button18.Text = "Button18";
             Button18.UseVisualStyleBackColor = true;
             // 
             // Button17
@@ -637,7 +637,7 @@ namespace GenialSiS
             Button17.Name = "Button17";
             Button17.Size = new Size(120, 24);
             Button17.TabIndex = 44;
-            Button17.Text = "Clear all";
+            Button17.Text = "Button17";
             Button17.UseVisualStyleBackColor = true;
             // 
             // Button16
@@ -646,7 +646,7 @@ namespace GenialSiS
             Button16.Name = "Button16";
             Button16.Size = new Size(120, 28);
             Button16.TabIndex = 45;
-            Button16.Text = "Send";
+            Button16.Text = "Button16";
             Button16.UseVisualStyleBackColor = true;
             // 
             // Button20
@@ -695,7 +695,7 @@ namespace GenialSiS
             Label18.Name = "Label18";
             Label18.Size = new Size(110, 16);
             Label18.TabIndex = 51;
-            Label18.Text = "Language:";
+            Label18.Text = "Label18";
             // 
             // language
             // 
@@ -711,7 +711,7 @@ namespace GenialSiS
             Label3.Name = "Label3";
             Label3.Size = new Size(110, 16);
             Label3.TabIndex = 53;
-            Label3.Text = "Opacity:";
+            Label3.Text = "Label3";
             // 
             // TrackBar1
             // 
@@ -730,7 +730,7 @@ namespace GenialSiS
             CheckBox2.Name = "CheckBox2";
             CheckBox2.Size = new Size(320, 20);
             CheckBox2.TabIndex = 55;
-            CheckBox2.Text = "Delete the original file";
+            CheckBox2.Text = "CheckBox2";
             CheckBox2.UseVisualStyleBackColor = true;
             // 
             // CheckBox3
@@ -739,7 +739,7 @@ namespace GenialSiS
             CheckBox3.Name = "CheckBox3";
             CheckBox3.Size = new Size(320, 20);
             CheckBox3.TabIndex = 56;
-            CheckBox3.Text = "Rename unsigned to signed";
+            CheckBox3.Text = "CheckBox3";
             CheckBox3.UseVisualStyleBackColor = true;
             // 
             // CheckBox4
@@ -748,7 +748,7 @@ namespace GenialSiS
             CheckBox4.Name = "CheckBox4";
             CheckBox4.Size = new Size(320, 20);
             CheckBox4.TabIndex = 57;
-            CheckBox4.Text = "Write the signed file beside GenialSiS";
+            CheckBox4.Text = "CheckBox4";
             CheckBox4.UseVisualStyleBackColor = true;
             // 
             // autoupdate
@@ -757,7 +757,7 @@ namespace GenialSiS
             autoupdate.Name = "autoupdate";
             autoupdate.Size = new Size(320, 20);
             autoupdate.TabIndex = 58;
-            autoupdate.Text = "Look for a new version at start";
+            autoupdate.Text = "autoupdate";
             autoupdate.UseVisualStyleBackColor = true;
             // 
             // debugx
@@ -766,7 +766,7 @@ namespace GenialSiS
             debugx.Name = "debugx";
             debugx.Size = new Size(320, 20);
             debugx.TabIndex = 59;
-            debugx.Text = "Debug log";
+            debugx.Text = "debugx";
             debugx.UseVisualStyleBackColor = true;
             // 
             // Button14
@@ -775,7 +775,7 @@ namespace GenialSiS
             Button14.Name = "Button14";
             Button14.Size = new Size(200, 24);
             Button14.TabIndex = 60;
-            Button14.Text = "Add \"certify with\"";
+            Button14.Text = "Button14";
             Button14.UseVisualStyleBackColor = true;
             // 
             // Button15
@@ -784,7 +784,7 @@ namespace GenialSiS
             Button15.Name = "Button15";
             Button15.Size = new Size(200, 24);
             Button15.TabIndex = 61;
-            Button15.Text = "Remove \"certify with\"";
+            Button15.Text = "Button15";
             Button15.UseVisualStyleBackColor = true;
             // 
             // Button5
@@ -793,7 +793,7 @@ namespace GenialSiS
             Button5.Name = "Button5";
             Button5.Size = new Size(200, 24);
             Button5.TabIndex = 62;
-            Button5.Text = "Look for a new version";
+            Button5.Text = "Button5";
             Button5.UseVisualStyleBackColor = true;
             // 
             // Label9
@@ -816,7 +816,7 @@ namespace GenialSiS
             Label10.Name = "Label10";
             Label10.Size = new Size(100, 16);
             Label10.TabIndex = 65;
-            Label10.Text = "GenialSiS";
+            Label10.Text = "Label10";
             // 
             // Label7
             // 
@@ -825,7 +825,7 @@ namespace GenialSiS
             Label7.Name = "Label7";
             Label7.Size = new Size(200, 16);
             Label7.TabIndex = 66;
-            Label7.Text = "info@maker.example";
+            Label7.Text = "Label7";
             // 
             // Label8
             // 
@@ -834,7 +834,7 @@ namespace GenialSiS
             Label8.Name = "Label8";
             Label8.Size = new Size(200, 16);
             Label8.TabIndex = 67;
-            Label8.Text = "www.maker.example";
+            Label8.Text = "Label8";
             // 
             // Label19
             // 
@@ -843,7 +843,7 @@ namespace GenialSiS
             Label19.Name = "Label19";
             Label19.Size = new Size(200, 16);
             Label19.TabIndex = 68;
-            Label19.Text = "www.maker.example";
+            Label19.Text = "Label19";
             // 
             // Label20
             // 

@@ -143,7 +143,7 @@ namespace GenialSiS
             ora2 = 0;
             objReg = new CReg();
             fatto = false;
-            exefolder = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath) + "\\";
+            exefolder = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath) + System.IO.Path.DirectorySeparatorChar;
             sValue = "";
             chiaveper = "profiles\\default\\chiave.txt";
             keyperc = "profiles\\default\\genialcert.key";
