@@ -13,9 +13,13 @@ build:
 	gcc -shared -fPIC -o stubs/libkernel32.so stubs/kernel32.c
 	dotnet build Programs.slnx
 
+# Each run has a HOME and a TMPDIR of its own: Mono keeps the file dialog's last folder and the
+# emulated registry under HOME, and a dialog that opens in a folder gone since then hangs.
 test: build
-	MONO_IOMAP=all LD_LIBRARY_PATH=$(CURDIR)/stubs PATH=$(CURDIR)/stubs:$$PATH xvfb-run -a sh -c '\
+	home=$$(mktemp -d); \
+	HOME=$$home TMPDIR=$$home MONO_IOMAP=all LD_LIBRARY_PATH=$(CURDIR)/stubs PATH=$(CURDIR)/stubs:$$PATH xvfb-run -a sh -c '\
 	  mono $(XUNIT) $(TESTS) -parallel none -noshadow; first=$$?; \
-	  mono $(GENIALSIS) -parallel none -noshadow && exit $$first'
+	  mono $(GENIALSIS) -parallel none -noshadow && exit $$first'; \
+	status=$$?; rm -rf $$home; exit $$status
 
 .PHONY: build test

@@ -132,7 +132,11 @@ public class WindowTests
     [Fact]
     public void ImportMakesAProfileOfACertificateAndAKey()
     {
-        var source = Profile("source");
+        // Chosen from a folder that stays, where the file dialog opens next time.
+        var source = Path.Combine(Path.GetTempPath(), "genialsis-" + System.Guid.NewGuid().ToString("N"));
+        Directory.CreateDirectory(source);
+        foreach (var file in Directory.GetFiles(Profile("source")))
+            File.Copy(file, Path.Combine(source, Path.GetFileName(file)));
         Start(new string[0], f =>
         {
             var dialogs = new Ui();
