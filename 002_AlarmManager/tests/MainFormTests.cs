@@ -8,7 +8,7 @@ using Xunit;
 public class MainFormTests
 {
     static readonly string Cfg = Path.Combine(Path.GetDirectoryName(typeof(MainForm).Assembly.Location), "alarms.cfg");
-    static readonly DateTime Later = DateTime.Today.Add(DateTime.Now.TimeOfDay).AddMinutes(2);
+    static readonly DateTime Later = DateTime.Now.AddMinutes(2);
     static readonly DateTime Earlier = DateTime.Now.AddMinutes(-2);
 
     internal static void WriteCfg(double version, bool[] on, DateTime[] times, short snooze, string tone)
