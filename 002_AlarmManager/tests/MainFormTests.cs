@@ -8,8 +8,18 @@ using Xunit;
 public class MainFormTests
 {
     static readonly string Cfg = Path.Combine(Path.GetDirectoryName(typeof(MainForm).Assembly.Location), "alarms.cfg");
-    static readonly DateTime Later = DateTime.Now.AddMinutes(2);
-    static readonly DateTime Earlier = DateTime.Now.AddMinutes(-2);
+    // Halfway from midnight to now and from now to midnight: both fall today at any hour.
+    static readonly DateTime Now = AwayFromMidnight();
+    static readonly DateTime Earlier = Now.Date.AddTicks(Now.TimeOfDay.Ticks / 2);
+    static readonly DateTime Later = Now.AddTicks((Now.Date.AddDays(1) - Now).Ticks / 2);
+
+    /// <summary>Now, after waiting out a day's last two minutes, so Later stays ahead meanwhile.</summary>
+    static DateTime AwayFromMidnight()
+    {
+        if (DateTime.Now.TimeOfDay > new TimeSpan(23, 58, 0))
+            System.Threading.Thread.Sleep(DateTime.Today.AddDays(1) - DateTime.Now + TimeSpan.FromSeconds(1));
+        return DateTime.Now;
+    }
 
     internal static void WriteCfg(double version, bool[] on, DateTime[] times, short snooze, string tone)
     {
@@ -51,6 +61,7 @@ public class MainFormTests
     }
 
     static AlarmPickerControl[] Rows(MainForm f) => Ui.Descendants(f).OfType<AlarmPickerControl>().ToArray();
+    static void Press(MainForm f, int row, Keys key) { Rows(f)[row].Focus(); Ui.Key(f, key); }
     static string Label(Form f, string name) => ((Label)Ui.Field(f, name)).Text;
     static void Menu(Form f, string name) => ((MenuItem)Ui.Field(f, name)).PerformClick();
 
@@ -92,21 +103,21 @@ public class MainFormTests
         Start<MainForm>(new string[0], f =>
         {
             var row = Rows(f)[0];
-            foreach (var k in new[] { Keys.D0, Keys.D7, Keys.D3, Keys.D0 }) Ui.Key(row, k);
+            Assert.True(row.Focused);
+            foreach (var k in new[] { Keys.D0, Keys.D7, Keys.D3, Keys.D0 }) Ui.Key(f, k);
             Assert.Equal("07:30", row.Value.ToString("HH:mm"));
             // Back on the hour, 7 then 2 makes 72, which is no hour: the 2 alone is kept.
-            Ui.Key(row, Keys.Left);
-            Ui.Key(row, Keys.D2);
+            Ui.Key(f, Keys.Left);
+            Ui.Key(f, Keys.D2);
             Assert.Equal("02:30", row.Value.ToString("HH:mm"));
-            Ui.Key(row, Keys.Right);
-            Ui.Key(row, Keys.D4);
+            Ui.Key(f, Keys.Right);
+            Ui.Key(f, Keys.D4);
             Assert.Equal("02:04", row.Value.ToString("HH:mm"));
-            Ui.Key(row, Keys.Enter);
+            Ui.Key(f, Keys.Enter);
             Assert.True(row.Checked);
-            Rows(f)[0].Focus();
-            Ui.Key(row, Keys.Up);
+            Ui.Key(f, Keys.Up);
             Assert.True(Rows(f)[3].Focused);
-            Ui.Key(Rows(f)[3], Keys.Down);
+            Ui.Key(f, Keys.Down);
             Assert.True(Rows(f)[0].Focused);
         });
     }
@@ -119,9 +130,9 @@ public class MainFormTests
         string told = null;
         Start<MainForm>(new string[0], f => told = Ui.Stderr(() =>
         {
-            Ui.Key(Rows(f)[1], Keys.Enter);
+            Press(f, 1, Keys.Enter);
             Assert.Equal("First Alarm: " + Earlier.ToString("HH:mm") + "(Tomorrow)", Label(f, "Next_Alarm"));
-            Ui.Key(Rows(f)[0], Keys.Enter);
+            Press(f, 0, Keys.Enter);
             Assert.Equal("First Alarm: " + Later.ToString("HH:mm"), Label(f, "Next_Alarm"));
         }));
         var tomorrow = Earlier.AddDays(1);
@@ -156,7 +167,7 @@ public class MainFormTests
         {
             Menu(f, "snooze_15");
             Assert.Equal(5, ReadCfg().snooze);
-            Ui.Key(Rows(f)[2], Keys.Enter);
+            Press(f, 2, Keys.Enter);
             Assert.Equal(15, ReadCfg().snooze);
         });
     }
@@ -177,8 +188,13 @@ public class MainFormTests
                 dialogs.Answering(() => Menu(f, "select_tone"), tones =>
                 {
                     var list = (ListView)Ui.Field(tones, "tones");
-                    Assert.Subset(list.Items.Cast<ListViewItem>().Select(i => i.Text).ToHashSet(), names.ToHashSet());
-                    list.Items.Cast<ListViewItem>().First(i => i.Text == "TESTHORN.WAV").Selected = true;
+                    // The rows a user sees: the item under each pixel down the list's left edge.
+                    var shown = Enumerable.Range(0, list.ClientSize.Height).Select(y => list.GetItemAt(2, y)?.Text);
+                    Assert.Subset(shown.ToHashSet(), names.ToHashSet());
+                    list.Focus();
+                    Ui.Key(tones, Keys.Home);
+                    for (int i = 0; i < list.Items.Count && list.SelectedItems.Cast<ListViewItem>().FirstOrDefault()?.Text != "TESTHORN.WAV"; i++)
+                        Ui.Key(tones, Keys.Down);
                     Menu(tones, "Play");
                     Menu(tones, "SelectIt");
                 });

@@ -121,9 +121,15 @@ public class Ui
         return type.GetMethod(method, All).Invoke(o, args);
     }
 
-    public static void Key(Control c, Keys key)
+    /// <summary>Presses key in form as its message loop hands a key on: to the focused control,
+    /// through the window's own key processing (command, input and dialog keys) first.</summary>
+    public static void Key(Form form, Keys key)
     {
-        Call(typeof(Control), c, "OnKeyDown", new KeyEventArgs(key));
+        Control c = form;
+        while (c is ContainerControl && ((ContainerControl)c).ActiveControl != null) c = ((ContainerControl)c).ActiveControl;
+        var m = Message.Create(c.Handle, 0x100 /* WM_KEYDOWN */, (IntPtr)key, IntPtr.Zero);
+        if (c.PreProcessControlMessage(ref m) != PreProcessControlState.MessageProcessed)
+            Call(typeof(Control), c, "WndProc", m);
     }
 
     [DllImport("libc")] static extern int dup(int fd);

@@ -219,6 +219,19 @@ namespace Alarm_Manager
 		}
 	
 
+		/// <summary>
+		/// Takes the arrow keys as input, so they reach KeyDown instead of moving focus.
+		/// </summary>
+		protected override bool IsInputKey(Keys keyData)
+		{
+			switch (keyData)
+			{
+				case Keys.Left: case Keys.Right: case Keys.Up: case Keys.Down:
+					return true;
+			}
+			return base.IsInputKey(keyData);
+		}
+
 		private DateTime internal_Value;
 		public DateTime Value
 		{

@@ -25,6 +25,7 @@ namespace Alarm_Manager
 		private System.Windows.Forms.MenuItem Play;
         private System.Windows.Forms.MenuItem CancelDialog;
         private System.Windows.Forms.MainMenu mainMenu1;
+        private System.Windows.Forms.ColumnHeader columnHeader1;
 
 		/// <summary>
 		/// Stays empty unless a tone was chosen before the form closed, for example after Cancel.
@@ -61,6 +62,7 @@ namespace Alarm_Manager
             this.Play = new System.Windows.Forms.MenuItem();
             this.CancelDialog = new System.Windows.Forms.MenuItem();
             this.tones = new System.Windows.Forms.ListView();
+            this.columnHeader1 = new System.Windows.Forms.ColumnHeader();
             this.mainMenu1.MenuItems.Add(this.SelectTone);
             this.mainMenu1.MenuItems.Add(this.menuItem2);
             this.SelectTone.Text = "Select";
@@ -75,10 +77,13 @@ namespace Alarm_Manager
             this.Play.Click += new System.EventHandler(this.Play_Click);
             this.CancelDialog.Text = "Cancel";
             this.CancelDialog.Click += new System.EventHandler(this.CancelDialog_Click);
+            this.tones.Columns.Add(this.columnHeader1);
             this.tones.BackColor = System.Drawing.Color.FromArgb(((System.Byte)(224)), ((System.Byte)(224)), ((System.Byte)(224)));
             this.tones.Location = new System.Drawing.Point(0, 0);
             this.tones.Size = new System.Drawing.Size(176, 180);
             this.tones.View = System.Windows.Forms.View.Details;
+            this.columnHeader1.Text = "Tone";
+            this.columnHeader1.Width = 172;
             this.ClientSize = new System.Drawing.Size(176, 180);
             this.Controls.Add(this.tones);
             this.Menu = this.mainMenu1;
