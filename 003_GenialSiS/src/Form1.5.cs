@@ -602,7 +602,7 @@ namespace GenialSiS
 				{
 					i = checked(i + 1);
 					line = sr.ReadLine();
-					if ((i != 1))
+					if ((i != userlist.SelectedIndex + 1))
 						sw.WriteLine(line);
 					
 				} while (!(sr.Peek() == -1));

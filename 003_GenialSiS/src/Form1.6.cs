@@ -113,7 +113,8 @@ namespace GenialSiS
 
         /// <summary>
         /// Makes a certificate-request profile for the IMEI in str: a new key, encrypted with a
-        /// random password kept in chiave.txt, and the request genialcert.csr, by makekeys.exe.
+        /// random password kept in chiave.txt, its certificate genialcert.cer and the request
+        /// genialcert.csr, by makekeys.exe.
         /// </summary>
         private void Button1_Click(object sender, EventArgs e)
         {
@@ -135,27 +136,34 @@ namespace GenialSiS
                 var password = ByteArrayToString(random);
                 File.WriteAllText(exefolder + folder + "chiave.txt", password);
 
-                var process = new Process();
-                process.StartInfo.FileName = exefolder + "makekeys.exe";
-                process.StartInfo.Arguments = "-password " + password + " -imei " + str.Text.Trim() + " \"" + folder + "genialcert.key\" \"" + folder + "genialcert.csr\"";
-                process.StartInfo.UseShellExecute = false;
-                process.StartInfo.CreateNoWindow = true;
-                process.StartInfo.RedirectStandardOutput = true;
-                process.StartInfo.WorkingDirectory = exefolder;
-                try
+                // A key and its self-signed certificate, then the request, with the IMEI as the name.
+                var dname = " -dname \"CN=" + str.Text.Trim() + "\"";
+                var files = " \"" + folder + "genialcert.key\" \"" + folder + "genialcert.cer\"";
+                foreach (var arguments in new[] { "-cert -password " + password + dname + files,
+                    "-req -password " + password + dname + files + " \"" + folder + "genialcert.csr\"" })
                 {
-                    process.Start();
-                    process.StandardOutput.ReadToEnd();
-                    process.WaitForExit();
-                }
-                catch (Exception)
-                {
-                    Interaction.MsgBox(lang("processerror"), MsgBoxStyle.OkOnly);
-                    return;
+                    var process = new Process();
+                    process.StartInfo.FileName = exefolder + "makekeys.exe";
+                    process.StartInfo.Arguments = arguments;
+                    process.StartInfo.UseShellExecute = false;
+                    process.StartInfo.CreateNoWindow = true;
+                    process.StartInfo.RedirectStandardOutput = true;
+                    process.StartInfo.WorkingDirectory = exefolder;
+                    try
+                    {
+                        process.Start();
+                        process.StandardOutput.ReadToEnd();
+                        process.WaitForExit();
+                    }
+                    catch (Exception)
+                    {
+                        Interaction.MsgBox(lang("processerror"), MsgBoxStyle.OkOnly);
+                        return;
+                    }
                 }
                 readprofile();
                 readprofilex();
-                if (File.Exists(exefolder + folder + "genialcert.key") && File.Exists(exefolder + folder + "genialcert.csr"))
+                if (new[] { "key", "cer", "csr" }.All(x => File.Exists(exefolder + folder + "genialcert." + x)))
                     Interaction.MsgBox(lang("completed"), MsgBoxStyle.Information);
                 else
                     Interaction.MsgBox(lang("generror"), MsgBoxStyle.Critical);

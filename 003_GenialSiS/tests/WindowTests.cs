@@ -112,20 +112,20 @@ public class WindowTests
     {
         Start(new string[0], f =>
         {
-            foreach (var user in new[] { "ann,one", "bob,two" })
+            foreach (var user in new[] { "ann,one", "bob,two", "cat,three" })
             {
                 C<TextBox>(f, "TextBox2").Text = user.Split(',')[0];
                 C<TextBox>(f, "TextBox3").Text = user.Split(',')[1];
                 Click(f, "Button13");
             }
-            Assert.Equal("ann,one\nbob,two\n", File.ReadAllText(Path.Combine(Folder, "user.txt")));
+            Assert.Equal("ann,one\nbob,two\ncat,three\n", File.ReadAllText(Path.Combine(Folder, "user.txt")));
             var users = C<ComboBox>(f, "userlist");
-            users.SelectedItem = "ann,one";
-            Assert.Equal("one", C<TextBox>(f, "TextBox3").Text);
-            Assert.Equal("ann", Ini("Personal", "user"));
+            users.SelectedItem = "bob,two";
+            Assert.Equal("two", C<TextBox>(f, "TextBox3").Text);
+            Assert.Equal("bob", Ini("Personal", "user"));
             Click(f, "Button12");
-            Assert.Equal("bob,two\n", File.ReadAllText(Path.Combine(Folder, "user.txt")));
-            Assert.Equal(new object[] { "bob,two" }, users.Items.Cast<object>());
+            Assert.Equal("ann,one\ncat,three\n", File.ReadAllText(Path.Combine(Folder, "user.txt")));
+            Assert.Equal(new object[] { "ann,one", "cat,three" }, users.Items.Cast<object>());
         });
     }
 
@@ -165,10 +165,14 @@ public class WindowTests
             Assert.Equal(new[] { "Completed." }, dialogs.Messages);
             Assert.Contains("request1", C<ComboBox>(f, "profilix").Items.Cast<object>());
         });
-        var dir = Path.Combine(Folder, "profiles", "request1");
-        Assert.Matches("^[0-9a-f]{32}$", File.ReadAllText(Path.Combine(dir, "chiave.txt")));
-        Assert.Contains("IMEI:123456789012345", Run("openssl", "req -noout -subject -in profiles/request1/genialcert.csr"));
-        Assert.Contains("ENCRYPTED", File.ReadAllText(Path.Combine(dir, "genialcert.key")));
+        // The key opens with chiave.txt; the certificate and the request are the key's.
+        var dir = "profiles/request1/genialcert.";
+        Assert.Contains("ENCRYPTED", File.ReadAllText(dir + "key"));
+        var modulus = Run("openssl", "rsa -noout -modulus -in " + dir + "key -passin pass:" + File.ReadAllText("profiles/request1/chiave.txt"));
+        Assert.StartsWith("Modulus=", modulus);
+        Assert.Equal(modulus, Run("openssl", "x509 -noout -modulus -in " + dir + "cer"));
+        Assert.Equal(modulus, Run("openssl", "req -noout -modulus -in " + dir + "csr"));
+        Assert.Contains("123456789012345", Run("openssl", "req -noout -subject -in " + dir + "csr"));
     }
 
     [Fact]
