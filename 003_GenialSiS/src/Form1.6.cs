@@ -90,20 +90,22 @@ namespace GenialSiS
 
         public void readprofile()
         {
-            profili.Items.Clear();
-            if (Directory.Exists(exefolder + "profiles"))
-                foreach (var folder in Directory.GetDirectories(exefolder + "profiles").OrderBy(f => f))
-                    profili.Items.Add(Path.GetFileName(folder));
-            profili.SelectedItem = INIAccess.INIRead(sPath, "Personal", "profile").Trim();
+            readprofiles(profili, "profile");
         }
 
         public void readprofilex()
         {
-            profilix.Items.Clear();
+            readprofiles(profilix, "profilex");
+        }
+
+        /// <summary>Lists the profile folders in list and picks the one saved under key.</summary>
+        private void readprofiles(ComboBox list, string key)
+        {
+            list.Items.Clear();
             if (Directory.Exists(exefolder + "profiles"))
                 foreach (var folder in Directory.GetDirectories(exefolder + "profiles").OrderBy(f => f))
-                    profilix.Items.Add(Path.GetFileName(folder));
-            profilix.SelectedItem = INIAccess.INIRead(sPath, "Personal", "profilex").Trim();
+                    list.Items.Add(Path.GetFileName(folder));
+            list.SelectedItem = INIAccess.INIRead(sPath, "Personal", key).Trim();
         }
 
         public int searchprofile()
