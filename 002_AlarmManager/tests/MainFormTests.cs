@@ -191,24 +191,38 @@ public class MainFormTests
                     // The rows a user sees: the item under each pixel down the list's left edge.
                     var shown = Enumerable.Range(0, list.ClientSize.Height).Select(y => list.GetItemAt(2, y)?.Text);
                     Assert.Subset(shown.ToHashSet(), names.ToHashSet());
-                    list.Focus();
-                    Ui.Key(tones, Keys.Home);
-                    for (int i = 0; i < list.Items.Count && list.SelectedItems.Cast<ListViewItem>().FirstOrDefault()?.Text != "TESTHORN.WAV"; i++)
-                        Ui.Key(tones, Keys.Down);
+                    Highlight(tones, "TESTHORN.WAV");
                     Menu(tones, "Play");
                     Menu(tones, "SelectIt");
                 });
                 Assert.Equal(@"\Windows\TESTHORN.WAV", MainForm.AudioFile);
                 Assert.Equal(@"\Windows\TESTHORN.WAV", ReadCfg().tone);
+                // Enter plays the highlighted tone and sets it in one step.
+                dialogs.Answering(() => Menu(f, "select_tone"), tones =>
+                {
+                    Highlight(tones, "TESTBELL.WAV");
+                    Ui.Key(tones, Keys.Enter);
+                    Assert.Equal(@"\Windows\TESTBELL.WAV", Ui.Field(tones, "SelectedTone"));
+                });
+                Assert.Equal(@"\Windows\TESTBELL.WAV", ReadCfg().tone);
                 dialogs.Answering(() => Menu(f, "select_tone"), tones => Menu(tones, "CancelDialog"));
-                Assert.Equal(@"\Windows\TESTHORN.WAV", MainForm.AudioFile);
+                Assert.Equal(@"\Windows\TESTBELL.WAV", MainForm.AudioFile);
             }));
         }
         finally
         {
             foreach (var n in names) File.Delete("/Windows/" + n);
         }
-        Assert.Contains(@"PlaySoundW: play \Windows\TESTHORN.WAV (file, async)", told);
+        foreach (var n in names) Assert.Contains(@"PlaySoundW: play \Windows\" + n + " (file, async)", told);
+    }
+
+    static void Highlight(Form tones, string name)
+    {
+        var list = (ListView)Ui.Field(tones, "tones");
+        list.Focus();
+        Ui.Key(tones, Keys.Home);
+        for (int i = 0; i < list.Items.Count && list.SelectedItems.Cast<ListViewItem>().FirstOrDefault()?.Text != name; i++)
+            Ui.Key(tones, Keys.Down);
     }
 
     [Fact]

@@ -88,6 +88,7 @@ namespace Alarm_Manager
             this.Controls.Add(this.tones);
             this.Menu = this.mainMenu1;
             this.Text = "List of Tones in Windows Folder";
+            this.KeyPreview = true;
             this.KeyDown += new System.Windows.Forms.KeyEventHandler(this.ListTones_KeyDown);
             this.Load += new System.EventHandler(this.ListTones_Load);
 
