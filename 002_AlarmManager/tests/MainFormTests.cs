@@ -80,6 +80,11 @@ public class MainFormTests
             Assert.Equal(7, MainForm.snooze_minutes);
             Assert.Equal(@"\Windows\BELL.WAV", MainForm.AudioFile);
             Assert.Equal("First Alarm: " + Earlier.ToString("HH:mm") + "(Tomorrow)", Label(f, "Next_Alarm"));
+            // Left alone, the window's timer writes the time again.
+            ((Label)Ui.Field(f, "current_time")).Text = "";
+            for (var end = DateTime.Now.AddSeconds(12); Label(f, "current_time") == "" && DateTime.Now < end; System.Threading.Thread.Sleep(50))
+                Application.DoEvents();
+            Assert.StartsWith("NOW : ", Label(f, "current_time"));
         });
     }
 

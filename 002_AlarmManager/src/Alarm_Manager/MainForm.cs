@@ -223,6 +223,7 @@ namespace Alarm_Manager
 			// 
 			// timer1
 			// 
+			this.timer1.Enabled = true;
 			this.timer1.Interval = 10000;
 			this.timer1.Tick += new System.EventHandler(this.timer1_Tick);
 			// 
