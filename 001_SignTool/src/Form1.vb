@@ -56,24 +56,27 @@ Public Class Form1
 
         Dim 变量 As Long
 
-        If Not TextBox_unsigned.Text = "" And Not TextBox_cer.Text = "" And Not TextBox_key.Text = "" And Not TextBox_save.Text = "" Then
+        If Not TextBox_unsigned.Text = "" And Not TextBox_cer.Text = "" And Not TextBox_key.Text = "" And Not TextBox_save.Text = "" And Not TextBox_signsis_exe.Text = "" Then
 
             If CheckBox1.Checked = True Then
 
                 ' The argument order is unsigned, output, certificate, key, then password. Only
                 ' the password is escaped; the paths are quoted as they stand.
                 If Not TextBox_code.Text = "" Then
-                    变量 = Shell("""" & TextBox_signsis_exe.Text & """ """ & TextBox_unsigned.Text & """ """ & TextBox_save.Text & """ """ & TextBox_cer.Text & """ """ & TextBox_key.Text & """ """ & EscapeArgument(TextBox_code.Text) & """", AppWinStyle.NormalFocus, False, -1)
+                    Using 进程 = Process.Start(New ProcessStartInfo(TextBox_signsis_exe.Text, """" & TextBox_unsigned.Text & """ """ & TextBox_save.Text & """ """ & TextBox_cer.Text & """ """ & TextBox_key.Text & """ """ & EscapeArgument(TextBox_code.Text) & """") With {.UseShellExecute = False})
+                        进程.WaitForExit() : 变量 = 进程.ExitCode
+                    End Using
 
-                    ' Wait is False, so Shell only returns the process ID. The check therefore
-                    ' reports whether the program started, never whether signing succeeded.
-                    If 变量 < 0 Or 变量 > 32 Then : MsgBox("sign完成!") : Else : MsgBox("sign失败!", MsgBoxStyle.Information) : End If
+                    ' signsis has ended: its exit code tells whether signing succeeded.
+                    If 变量 = 0 Then : MsgBox("sign完成!") : Else : MsgBox("sign失败!", MsgBoxStyle.Information) : End If
                 Else : MsgBox("密码未填写!", MsgBoxStyle.Information) : End If
 
 
             Else
-                变量 = Shell("""" & TextBox_signsis_exe.Text & """ """ & TextBox_unsigned.Text & """ """ & TextBox_save.Text & """ """ & TextBox_cer.Text & """ """ & TextBox_key.Text & """", AppWinStyle.NormalFocus, False, -1)
-                If 变量 < 0 Or 变量 > 32 Then : MsgBox("sign完成!") : Else : MsgBox("sign失败!", MsgBoxStyle.Information) : End If
+                Using 进程 = Process.Start(New ProcessStartInfo(TextBox_signsis_exe.Text, """" & TextBox_unsigned.Text & """ """ & TextBox_save.Text & """ """ & TextBox_cer.Text & """ """ & TextBox_key.Text & """") With {.UseShellExecute = False})
+                    进程.WaitForExit() : 变量 = 进程.ExitCode
+                End Using
+                If 变量 = 0 Then : MsgBox("sign完成!") : Else : MsgBox("sign失败!", MsgBoxStyle.Information) : End If
             End If
 
         Else : MsgBox("填写不完整!", MsgBoxStyle.Information)

@@ -115,8 +115,10 @@ Public Class Form1Tests
                    Using f As New Form1()
                        f.Show()
                        Dim dialogs As New Ui()
-                       dialogs.Answering(Sub() Click(f, "Button_sign"), dialogs.Reply())
                        Fill(f, W("plain.key"), W("plain-signed.sis"))
+                       Ui.Find(Of TextBox)(f, "TextBox_signsis_exe").Text = ""
+                       dialogs.Answering(Sub() Click(f, "Button_sign"), dialogs.Reply())
+                       Ui.Find(Of TextBox)(f, "TextBox_signsis_exe").Text = Signsis
                        Ui.Find(Of CheckBox)(f, "CheckBox1").Checked = True
                        dialogs.Answering(Sub() Click(f, "Button_sign"), dialogs.Reply())
                        Ui.Find(Of CheckBox)(f, "CheckBox1").Checked = False
@@ -134,10 +136,12 @@ Public Class Form1Tests
                        f.Show()
                        Fill(f, W("odd.key"), W("odd-signed.sis"))
                        Ui.Find(Of CheckBox)(f, "CheckBox1").Checked = True
-                       Ui.Find(Of TextBox)(f, "TextBox_code").Text = "p""w\"
+                       Ui.Find(Of TextBox)(f, "TextBox_code").Text = "p""w"
                        Dim dialogs As New Ui()
                        dialogs.Answering(Sub() Click(f, "Button_sign"), dialogs.Reply())
-                       Assert.Equal({"sign完成!"}, dialogs.Messages)
+                       Ui.Find(Of TextBox)(f, "TextBox_code").Text = "p""w\"
+                       dialogs.Answering(Sub() Click(f, "Button_sign"), dialogs.Reply())
+                       Assert.Equal({"sign失败!", "sign完成!"}, dialogs.Messages)
                        AssertSigned(W("odd-signed.sis"))
                    End Using
                End Sub)
