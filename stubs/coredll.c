@@ -23,3 +23,9 @@ void *SetPowerRequirement(const char *device, int state, unsigned flags, void *s
     fprintf(stderr, "SetPowerRequirement: %s to D%d (flags %u)\n", device, state, flags);
     return (void *)1;
 }
+
+unsigned ReleasePowerRequirement(void *request)
+{
+    fprintf(stderr, "ReleasePowerRequirement: %p\n", request);
+    return 0;
+}

@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using System.Windows.Forms;
 using Alarm_Manager;
 using Xunit;
@@ -28,6 +29,7 @@ public class AlarmingFormTests
             })));
         Assert.False(ringing.Visible);
         Assert.Contains("SetPowerRequirement: BKL1: to D0", told);
+        Assert.Contains("ReleasePowerRequirement", told);
         Assert.Contains(@"PlaySoundW: play \Windows\BELL.WAV (file, async, loop)", told);
         Assert.Contains(@"PlaySoundW: play \Windows\BELL.WAV (file, async)" + "\n", told);
     }
@@ -36,7 +38,7 @@ public class AlarmingFormTests
     public void TheCountdownRestartsThreeTimesThenStops()
     {
         MainForm.snooze_minutes = 1;
-        Ui.Sta(() =>
+        var told = Ui.Stderr(() => Ui.Sta(() =>
         {
             using (var f = new AlarmingForm())
             {
@@ -49,7 +51,8 @@ public class AlarmingFormTests
                 Assert.Equal("STOPPED", Label(f, "time_left_label"));
                 Assert.False(((Timer)Ui.Field(f, "timer1")).Enabled);
             }
-        });
+        }));
+        Assert.EndsWith("(file, async)", told.Split('\n').Last(l => l.StartsWith("PlaySoundW")));
     }
 
     [Fact]

@@ -342,6 +342,8 @@ namespace Alarm_Manager
 			e.Graphics.DrawString(":", this.Font, forebrush, pos[1],  (int)top_margin );
 			pos[2] = (int)(pos[1] + e.Graphics.MeasureString(":.",this.Font).Width);
 			e.Graphics.DrawString(DD(this.Value.Minute.ToString()), this.Font,(myfocus==1)?yellowbrush:forebrush, pos[2],  (int)top_margin);
+			cyanbrush.Dispose(); selectbrush.Dispose(); whitebrush.Dispose(); blackbrush.Dispose();
+			forebrush.Dispose(); yellowbrush.Dispose(); forepen.Dispose();
 		}
 	}
 }

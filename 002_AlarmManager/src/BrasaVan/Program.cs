@@ -3,8 +3,9 @@
  * down to each snooze repeat. On load the screen keeps the backlight on. If
  * MainForm.snooze_minutes is set, it starts a one-second timer and loops the tone from
  * MainForm.AudioFile. Each tick updates the remaining time, and each time the countdown reaches
- * zero the loop and the countdown restart, until the fourth expiry stops the timer. Keys and the
- * menu items turn the loop into one last pass, and keys also reset the countdown.
+ * zero the loop and the countdown restart, until the fourth expiry plays one last pass and stops
+ * the timer; closing the screen releases the backlight. Keys and the menu items turn the loop
+ * into one last pass, and keys also reset the countdown.
  */
 using System;
 using System.Windows.Forms;
@@ -84,6 +85,12 @@ namespace Alarm_Manager
         [DllImport("coredll")]
         public static extern IntPtr SetPowerRequirement(string pvDevice, Int32 DeviceState, UInt32 DeviceFlags, IntPtr pvSystemState, UInt32 StateFlags);
 
+        /// <summary>
+        /// Used when the screen closes to give the backlight back to the power manager.
+        /// </summary>
+        [DllImport("coredll")]
+        public static extern UInt32 ReleasePowerRequirement(IntPtr hPowerReq);
+
         [DllImport("coredll")]
         public static extern IntPtr GetDesktopWindow();
 
@@ -103,6 +110,10 @@ namespace Alarm_Manager
 		/// Number of times the countdown has reached zero.
 		/// </summary>
 		private int times_played = 0;
+		/// <summary>
+		/// The backlight request made on load, released when the screen closes.
+		/// </summary>
+		private IntPtr hResult;
 
 		public AlarmingForm()
 		{
@@ -215,7 +226,7 @@ namespace Alarm_Manager
             string sDevice = "BKL1:";           //backlight device
             // Asks the power manager to hold the backlight device at full power (state 0) while
             // the alarm is showing.
-            IntPtr hResult = SetPowerRequirement(sDevice, 0, 0x00000001, IntPtr.Zero, 0);
+            hResult = SetPowerRequirement(sDevice, 0, 0x00000001, IntPtr.Zero, 0);
 
 			// With no snooze length the countdown is hidden, and neither the timer nor the tone is
 			// started.
@@ -235,6 +246,12 @@ namespace Alarm_Manager
 			this.label1.Text = DateTime.Now.ToShortTimeString();
 		}
 
+		protected override void OnClosed(EventArgs e)
+		{
+			ReleasePowerRequirement(hResult);
+			base.OnClosed(e);
+		}
+
 		private void timer1_Tick(object sender, System.EventArgs e)
 		{
 			this.seconds_left--;
@@ -252,8 +269,8 @@ namespace Alarm_Manager
 			this.time_left_label.Text = AlarmPickerControl.DD((this.seconds_left/60).ToString()) + " : " + 
 				AlarmPickerControl.DD((this.seconds_left%60).ToString());
 
-			// On the fourth expiry the tone is still restarted, and then the timer stops and the
-			// screen reads STOPPED.
+			// On the fourth expiry the tone plays one last pass, the timer stops and the screen
+			// reads STOPPED.
 			if (this.seconds_left <=0)
 			{
 				Play(true);
@@ -261,6 +278,7 @@ namespace Alarm_Manager
 				this.times_played++;
 				if (this.times_played >3)
 				{
+					Play(false);
 					this.timer1.Enabled = false;
 					snooze_label.Text = "";
 					time_left_label.Text = "STOPPED";
