@@ -649,7 +649,7 @@ namespace GenialSiS
 				try {
 					if (File.Exists(exefolder + chiaveper)) {
 						stream = new StreamReader(exefolder + chiaveper);
-						chiaveinser = " " + stream.ReadLine().ToString().Trim();
+						chiaveinser = " " + (stream.ReadLine() ?? "").Trim();
 						stream.Close();
 					}
 				} catch (Exception) {
@@ -729,8 +729,9 @@ namespace GenialSiS
 					CMD_Work = myProcess.StandardError;
 					myStreamWriter.Close();
 					
-					avvisivarii = CMD_Work.ReadLine();
+					var avvisi = CMD_Work.ReadToEndAsync();
 					risposta = myStreamReader.ReadToEnd();
+					avvisivarii = avvisi.Result;
 					
 					if (! myProcess.WaitForExit(5000)) {
 						myProcess.Kill();
@@ -756,7 +757,7 @@ namespace GenialSiS
 						//all right
 						if (CheckBox2.Checked) {
 							//vogliamo eliminare il file originale?
-							if (! errore) {
+							if (! errore && File.Exists(percorso)) {
 								if (File.Exists(nomefile.ToString())) {
 									File.Delete(nomefile.ToString());
 								} else {

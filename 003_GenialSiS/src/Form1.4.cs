@@ -34,6 +34,7 @@ namespace GenialSiS
             StreamReader sre;
             Exception ex2;
             int c;
+            bool errori = false;
 
             if (Operators.ConditionalCompareObjectEqual(profili.SelectedItem, "", false))
             {
@@ -157,8 +158,9 @@ namespace GenialSiS
                         r = p.StandardOutput;
                         sre = p.StandardError;
 
-                        riga = sre.ReadLine();
+                        var errorelinee = sre.ReadToEndAsync();
                         output = r.ReadToEnd();
+                        riga = errorelinee.Result;
                         if (!p.WaitForExit(5000))
                             p.Kill();
                         r.Close();
@@ -197,21 +199,9 @@ namespace GenialSiS
                             Interaction.MsgBox(scandir + num + " :" + lang("generror") + " - N. 2", MsgBoxStyle.OkOnly, null);
                             errore = true;
                         }
-                        if (CheckBox2.Checked)
-                        {
-                            if (!errore)
-                            {
-                                if (System.IO.File.Exists(ListBox1.Items[k].ToString()))
-                                    System.IO.File.Delete(ListBox1.Items[k].ToString());
-                                else
-                                {
-                                    Interaction.MsgBox(scandir + num + " :" + lang("impoxel"), MsgBoxStyle.OkOnly, null);
-                                }
-                            }
-                        }
                         if (CheckBox4.Checked)
                         {
-                            if (!System.IO.File.Exists(nomesis + num))
+                            if (!System.IO.File.Exists(exefolder + nomesis + num))
                             {
                                 Interaction.MsgBox(lang("generror"), MsgBoxStyle.OkOnly, null);
                                 errore = true;
@@ -225,10 +215,25 @@ namespace GenialSiS
                                 errore = true;
                             }
                         }
+                        if (CheckBox2.Checked)
+                        {
+                            // signed in place (same name, same folder): the original is the signed file
+                            if (!errore && Path.GetFullPath(ListBox1.Items[k].ToString()) != Path.GetFullPath(CheckBox4.Checked ? exefolder + nomesis + num : sis1))
+                            {
+                                if (System.IO.File.Exists(ListBox1.Items[k].ToString()))
+                                    System.IO.File.Delete(ListBox1.Items[k].ToString());
+                                else
+                                {
+                                    Interaction.MsgBox(scandir + num + " :" + lang("impoxel"), MsgBoxStyle.OkOnly, null);
+                                }
+                            }
+                        }
+                        if (errore)
+                            errori = true;
 
 
                     }
-                    if (!errore)
+                    if (!errori)
                     {
                         ListBox1.Items.Clear();
                         Interaction.MsgBox(lang("successcert"), MsgBoxStyle.OkOnly, null);

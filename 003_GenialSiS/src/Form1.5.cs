@@ -30,6 +30,7 @@ namespace GenialSiS
 			StreamReader errorReader = default(StreamReader);
 			StreamWriter inputWriter = default(StreamWriter);
 			StreamReader outputReader = default(StreamReader);
+			bool anyError = false;
 			if ((ListBox1.Items.Count < 1))
 			{
 				Interaction.MsgBox(lang("selectafile"), MsgBoxStyle.Critical, null);
@@ -135,6 +136,8 @@ namespace GenialSiS
 				if (!File.Exists(ListBox1.Items[index].ToString()))
 				{
 					Interaction.MsgBox(Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(lang("thefile"), Conversions.ToString(' ')), fileName), extension), Conversions.ToString(' ')), lang("doesnotexists"))), MsgBoxStyle.OkOnly, null);
+					inputWriter.Close();
+					process.Close();
 					return;
 				}
 				
@@ -177,9 +180,10 @@ namespace GenialSiS
 				inputWriter.Write(command);
 				inputWriter.Write("exit" + Environment.NewLine);
 				
-				errorLine = errorReader.ReadLine();
+				var errorText = errorReader.ReadToEndAsync();
 				
 				output = outputReader.ReadToEnd();
+				errorLine = errorText.Result;
 				
 				if (!(process.WaitForExit(5000)))
 					process.Kill();
@@ -209,26 +213,9 @@ namespace GenialSiS
 					errore = true;
 				}
 				
-				if (CheckBox2.Checked)
-				{
-					if (!errore)
-					{
-						if (File.Exists(ListBox1.Items[index].ToString()))
-						{
-							File.Delete(ListBox1.Items[index].ToString());
-						}
-						else
-						{
-							Interaction.MsgBox(Conversions.ToString(Operators.ConcatenateObject(originalName + extension + " :", lang("impoxel"))), MsgBoxStyle.OkOnly, null);
-						}
-						
-					}
-					
-				}
-				
 				if (CheckBox4.Checked)
 				{
-					if (!File.Exists(fileName + extension))
+					if (!File.Exists(exefolder + fileName + extension))
 					{
 						Interaction.MsgBox(lang("generror"), MsgBoxStyle.OkOnly, null);
 						errore = true;
@@ -245,9 +232,30 @@ namespace GenialSiS
 					
 				}
 				
+				if (CheckBox2.Checked)
+				{
+					// unsigned in place (same name, same folder): the original is the unsigned file
+					if (!errore && Path.GetFullPath(ListBox1.Items[index].ToString()) != Path.GetFullPath(CheckBox4.Checked ? exefolder + fileName + extension : outputPath))
+					{
+						if (File.Exists(ListBox1.Items[index].ToString()))
+						{
+							File.Delete(ListBox1.Items[index].ToString());
+						}
+						else
+						{
+							Interaction.MsgBox(Conversions.ToString(Operators.ConcatenateObject(originalName + extension + " :", lang("impoxel"))), MsgBoxStyle.OkOnly, null);
+						}
+						
+					}
+					
+				}
+				
+				if (errore)
+					anyError = true;
+				
 			}
 			
-			if (!errore)
+			if (!anyError)
 			{
 				ListBox1.Items.Clear();
 				Interaction.MsgBox(lang("decomp"), MsgBoxStyle.OkOnly, null);

@@ -24,6 +24,19 @@ public class SignTests
         return path;
     }
 
+    /// <summary>signsis.exe beside the program, rewritten: one that fails with a message that the
+    /// callers don't know, one that writes much to its output before it signs.</summary>
+    static readonly string Tool = Path.Combine(Folder, "signsis.exe");
+    const string Failing = "#!/bin/sh\necho out of memory\nexit 1\n";
+    static readonly string Verbose = "#!/bin/sh\nhead -c 200000 /dev/zero | tr '\\0' v\nexec \"" + Path.Combine(Stubs, "signsis.exe") + "\" \"$@\"\n";
+
+    string Signed(string name)
+    {
+        var path = W(name);
+        Run(Path.Combine(Stubs, "signsis.exe"), "\"" + W("source.sis", Unsigned) + "\" \"" + path + "\" profiles/p1/genialcert.cer profiles/p1/genialcert.key secret");
+        return path;
+    }
+
     static void Drop(Form1 f, params string[] files)
     {
         var list = C<ListBox>(f, "ListBox1");
@@ -67,6 +80,7 @@ public class SignTests
             C<CheckBox>(f, "CheckBox2").Checked = true;
             C<CheckBox>(f, "CheckBox4").Checked = true;
             Drop(f, a);
+            System.Environment.CurrentDirectory = work;
             Assert.Equal(new[] { "The files were signed." }, Says(f, "Button3"));
         });
         Assert.False(File.Exists(a));
@@ -81,8 +95,9 @@ public class SignTests
         Start(new string[0], f =>
         {
             Assert.Equal(new[] { "Add a file first." }, Says(f, "Button3"));
-            Drop(f, W("text.sis", new byte[] { 1, 2, 3, 4, 5 }));
+            Drop(f, W("text.sis", new byte[] { 1, 2, 3, 4, 5 }), W("b.sis", Unsigned));
             Assert.Equal(new[] { "text.sis :is not a SIS file.", "An error occurred." }, Says(f, "Button3", 2));
+            Assert.Equal(2, C<ListBox>(f, "ListBox1").Items.Count);
             Click(f, "Button7");
             Drop(f, W("gone.sis", Unsigned));
             File.Delete(W("gone.sis"));
@@ -101,6 +116,56 @@ public class SignTests
     }
 
     [Fact]
+    public void SignDeletesAnOriginalOnlyWhenASignedCopyStands()
+    {
+        var a = W("a.sis", Unsigned);
+        var b = W("b_unsigned.sis", Unsigned);
+        Start(new string[0], f =>
+        {
+            C<CheckBox>(f, "CheckBox2").Checked = true;
+            C<CheckBox>(f, "CheckBox3").Checked = false;
+            File.WriteAllText(Tool, Failing);
+            Drop(f, a);
+            Assert.Equal(new[] { "An error occurred." }, Says(f, "Button3"));
+            Click(f, "Button7");
+            File.WriteAllText(Tool, Verbose);
+            Drop(f, b);
+            Assert.Equal(new[] { "The files were signed." }, Says(f, "Button3"));
+        });
+        Assert.True(File.Exists(a));
+        Assert.True(SignedFrom(b, Unsigned));
+    }
+
+    [Fact]
+    public void UnsignDeletesAnOriginalOnlyWhenAnUnsignedCopyStands()
+    {
+        var a = Signed("a_signed.sis");
+        var b = Signed("b_signed.sis");
+        var c = Signed("c.sis");
+        Start(new string[0], f =>
+        {
+            C<CheckBox>(f, "CheckBox2").Checked = true;
+            C<CheckBox>(f, "CheckBox3").Checked = false;
+            File.WriteAllText(Tool, Failing);
+            Drop(f, c);
+            Assert.Equal("An error occurred.", Says(f, "Button11", 2).Last());
+            Click(f, "Button7");
+            File.WriteAllText(Tool, Verbose);
+            Drop(f, a);
+            Assert.Equal("The signatures were removed.", Says(f, "Button11", 2).Last());
+            C<CheckBox>(f, "CheckBox4").Checked = true;
+            System.Environment.CurrentDirectory = work;
+            Drop(f, b);
+            Assert.Equal("The signatures were removed.", Says(f, "Button11", 2).Last());
+        });
+        Assert.True(File.Exists(c));
+        Assert.Equal(Unsigned, File.ReadAllBytes(a));
+        Assert.False(File.Exists(b));
+        Assert.Equal(Unsigned, File.ReadAllBytes(Path.Combine(Folder, "b_signed.sis")));
+        File.Delete(Path.Combine(Folder, "b_signed.sis"));
+    }
+
+    [Fact]
     public void UnsignTakesTheSignatureOffThroughCmd()
     {
         var signed = W("a_signed_p1.sis");
@@ -113,9 +178,10 @@ public class SignTests
             Assert.Single(C<ListBox>(f, "ListBox1").Items);
             dialogs.Answering(() => Click(f, "Button11"), dialogs.Reply(DialogResult.Yes), dialogs.Reply());
             Assert.Equal("The signatures were removed.", dialogs.Messages.Last());
-            Drop(f, W("a.sis"));
+            Drop(f, W("a.sis"), signed);
             dialogs.Answering(() => Click(f, "Button11"), dialogs.Reply(DialogResult.Yes), dialogs.Reply(), dialogs.Reply());
             Assert.Equal(new[] { "a.sis :is not signed: there is no signature to remove.", "An error occurred." }, dialogs.Messages.Skip(4));
+            Assert.Equal(2, C<ListBox>(f, "ListBox1").Items.Count);
         });
         Assert.Equal(Unsigned, File.ReadAllBytes(W("a_unsigned_p1.sis")));
     }
