@@ -85,7 +85,7 @@ namespace GenialSiS
                         WebBrowser4.Document.Forms[0].All["imei"].InnerText = imeios.Text.Trim();
                         WebBrowser4.Document.Forms[0].All["email"].InnerText = emailos.Text.Trim();
                         WebBrowser4.Document.Forms[0].All["application"].Focus();
-                        SendKeys.Send(stringaos);
+                        SendKeys.Send(Regex.Replace(stringaos, @"[+^%~(){}\[\]]", "{$0}"));
                         Timer3.Start();
                         Timer3.Interval = 2000;
                         certificax = false;

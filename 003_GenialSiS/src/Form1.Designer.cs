@@ -139,7 +139,7 @@ namespace GenialSiS
 
                         var percorsocsr = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(exefolder + "profiles\\", profilix.SelectedItem.ToString().Trim()), @"\genialcert.csr"));
 
-                        SendKeys.Send(percorsocsr);
+                        SendKeys.Send(Regex.Replace(percorsocsr, @"[+^%~(){}\[\]]", "{$0}"));
                     }
                     catch (Exception ex)
                     {
@@ -218,7 +218,7 @@ namespace GenialSiS
         private void WebBrowser2_DocumentCompleted(object sender, WebBrowserDocumentCompletedEventArgs e)
         {
             var percorso = WebBrowser2.Document.Url.Host + WebBrowser2.Document.Url.PathAndQuery;
-            int remoteversion, localversion;
+            Version remoteversion, localversion;
             Array read_info;
 
             try
@@ -227,8 +227,8 @@ namespace GenialSiS
                 {
                     read_info = WebBrowser2.DocumentText.Split('|');
                     // Versione Attuale
-                    localversion = Conversions.ToInteger(Conversions.ToString(My.MyProject.Application.Info.Version.Major) + "." + Conversions.ToString(My.MyProject.Application.Info.Version.Minor));
-                    remoteversion = Conversions.ToInteger(Conversions.ToString(RuntimeHelpers.GetObjectValue(NewLateBinding.LateIndexGet(read_info, new object[] { 0 }, null))));
+                    localversion = new Version(Conversions.ToString(My.MyProject.Application.Info.Version.Major) + "." + Conversions.ToString(My.MyProject.Application.Info.Version.Minor));
+                    remoteversion = new Version(Conversions.ToString(RuntimeHelpers.GetObjectValue(NewLateBinding.LateIndexGet(read_info, new object[] { 0 }, null))));
                     if (remoteversion > localversion)
                     {
                         var intro = Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(lang("haila"), " v"), My.MyProject.Application.Info.Version.Major), "."), My.MyProject.Application.Info.Version.Minor), " e "), lang("onlineis")), " v");
@@ -266,7 +266,7 @@ namespace GenialSiS
                 var loopTo = checked(FileList.Length - 1);
                 for (i = 0; i <= loopTo; i++)
                 {
-                    if (Regex.Match(FileList.GetValue(i).ToString(), @"(\.sis|\.sisx)", RegexOptions.IgnoreCase).Success)
+                    if (Regex.Match(FileList.GetValue(i).ToString(), @"(\.sis|\.sisx)$", RegexOptions.IgnoreCase).Success)
                         ListBox1.Items.Add(FileList.GetValue(i));
                 }
             }
@@ -337,6 +337,7 @@ namespace GenialSiS
                     File.Delete((exefolder + "profiles\\" + profilo.Trim() + "\\genialcert.csr"));
                     File.Delete((exefolder + "profiles\\" + profilo.Trim() + "\\genialcert.key"));
                     File.Delete((exefolder + "profiles\\" + profilo.Trim() + "\\genialcert.cer"));
+                    File.Delete((exefolder + "profiles\\" + profilo.Trim() + "\\chiave.txt"));
                 }
             }
             catch (Exception ex)
@@ -405,6 +406,8 @@ namespace GenialSiS
             }
             catch (Exception ex)
             {
+                errore = true;
+                Interaction.MsgBox(lang("generror"), MsgBoxStyle.OkOnly, null);
             }
 
             if (!errore)

@@ -239,6 +239,7 @@ namespace GenialSiS
             }
             catch (Exception ex)
             {
+                Interaction.MsgBox(MyProject.Forms.Form1.lang("generror"), MsgBoxStyle.OkOnly);
             }
         }
 
@@ -279,6 +280,7 @@ namespace GenialSiS
                     }
                     catch (Exception ex)
                     {
+                        Interaction.MsgBox(MyProject.Forms.Form1.lang("generror"), MsgBoxStyle.OkOnly);
                     }
                 }
             }

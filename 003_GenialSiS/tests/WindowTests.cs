@@ -145,9 +145,14 @@ public class WindowTests
                 Ui.Choose(Path.Combine(source, "genialcert.key")), Ui.Choose(Path.Combine(source, "genialcert.cer")),
                 Input("imported1"), dialogs.Reply());
             Assert.Equal(new[] { "Import done." }, dialogs.Messages);
+            // Again into the same profile, with another password.
+            C<TextBox>(f, "pwdkey").Text = "other";
+            dialogs.Answering(() => Click(f, "Button9"), Input("imported1"), dialogs.Reply(DialogResult.Yes), dialogs.Reply());
+            Assert.Equal("Import done.", dialogs.Messages.Last());
         });
-        foreach (var file in new[] { "genialcert.key", "genialcert.cer", "chiave.txt" })
+        foreach (var file in new[] { "genialcert.key", "genialcert.cer" })
             Assert.Equal(File.ReadAllText(Path.Combine(source, file)), File.ReadAllText(Path.Combine(Folder, "profiles", "imported1", file)));
+        Assert.Equal("other", File.ReadAllText(Path.Combine(Folder, "profiles", "imported1", "chiave.txt")));
         Assert.Equal("imported1", Ini("Personal", "profile"));
     }
 
