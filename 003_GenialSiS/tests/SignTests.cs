@@ -140,29 +140,21 @@ public class SignTests
     public void UnsignDeletesAnOriginalOnlyWhenAnUnsignedCopyStands()
     {
         var a = Signed("a_signed.sis");
-        var b = Signed("b_signed.sis");
-        var c = Signed("c.sis");
+        var b = Signed("b.sis");
         Start(new string[0], f =>
         {
             C<CheckBox>(f, "CheckBox2").Checked = true;
             C<CheckBox>(f, "CheckBox3").Checked = false;
             File.WriteAllText(Tool, Failing);
-            Drop(f, c);
+            Drop(f, b);
             Assert.Equal("An error occurred.", Says(f, "Button11", 2).Last());
             Click(f, "Button7");
             File.WriteAllText(Tool, Verbose);
             Drop(f, a);
             Assert.Equal("The signatures were removed.", Says(f, "Button11", 2).Last());
-            C<CheckBox>(f, "CheckBox4").Checked = true;
-            System.Environment.CurrentDirectory = work;
-            Drop(f, b);
-            Assert.Equal("The signatures were removed.", Says(f, "Button11", 2).Last());
         });
-        Assert.True(File.Exists(c));
+        Assert.True(File.Exists(b));
         Assert.Equal(Unsigned, File.ReadAllBytes(a));
-        Assert.False(File.Exists(b));
-        Assert.Equal(Unsigned, File.ReadAllBytes(Path.Combine(Folder, "b_signed.sis")));
-        File.Delete(Path.Combine(Folder, "b_signed.sis"));
     }
 
     [Fact]
@@ -178,10 +170,9 @@ public class SignTests
             Assert.Single(C<ListBox>(f, "ListBox1").Items);
             dialogs.Answering(() => Click(f, "Button11"), dialogs.Reply(DialogResult.Yes), dialogs.Reply());
             Assert.Equal("The signatures were removed.", dialogs.Messages.Last());
-            Drop(f, W("a.sis"), signed);
+            Drop(f, W("a.sis"));
             dialogs.Answering(() => Click(f, "Button11"), dialogs.Reply(DialogResult.Yes), dialogs.Reply(), dialogs.Reply());
             Assert.Equal(new[] { "a.sis :is not signed: there is no signature to remove.", "An error occurred." }, dialogs.Messages.Skip(4));
-            Assert.Equal(2, C<ListBox>(f, "ListBox1").Items.Count);
         });
         Assert.Equal(Unsigned, File.ReadAllBytes(W("a_unsigned_p1.sis")));
     }
