@@ -160,8 +160,8 @@ public class SignTests
     [Fact]
     public void UnsignTakesTheSignatureOffThroughCmd()
     {
-        var signed = W("a_signed_p1.sis");
-        Run(Path.Combine(Stubs, "signsis.exe"), "\"" + W("a.sis", Unsigned) + "\" \"" + signed + "\" profiles/p1/genialcert.cer profiles/p1/genialcert.key secret");
+        W("a.sis", Unsigned);
+        var signed = Signed("a_signed_p1.sis");
         Start(new string[0], f =>
         {
             Drop(f, signed);
