@@ -54,7 +54,7 @@ Public Class Form1
 
     Private Sub Button_sign_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_sign.Click
 
-        Dim 变量 As Long
+        Dim exitCode As Long
 
         If Not TextBox_unsigned.Text = "" And Not TextBox_cer.Text = "" And Not TextBox_key.Text = "" And Not TextBox_save.Text = "" And Not TextBox_signsis_exe.Text = "" Then
 
@@ -63,20 +63,20 @@ Public Class Form1
                 ' The argument order is unsigned, output, certificate, key, then password. Only
                 ' the password is escaped; the paths are quoted as they stand.
                 If Not TextBox_code.Text = "" Then
-                    Using 进程 = Process.Start(New ProcessStartInfo(TextBox_signsis_exe.Text, """" & TextBox_unsigned.Text & """ """ & TextBox_save.Text & """ """ & TextBox_cer.Text & """ """ & TextBox_key.Text & """ """ & EscapeArgument(TextBox_code.Text) & """") With {.UseShellExecute = False})
-                        进程.WaitForExit() : 变量 = 进程.ExitCode
+                    Using signsis = Process.Start(New ProcessStartInfo(TextBox_signsis_exe.Text, """" & TextBox_unsigned.Text & """ """ & TextBox_save.Text & """ """ & TextBox_cer.Text & """ """ & TextBox_key.Text & """ """ & EscapeArgument(TextBox_code.Text) & """") With {.UseShellExecute = False})
+                        signsis.WaitForExit() : exitCode = signsis.ExitCode
                     End Using
 
                     ' signsis has ended: its exit code tells whether signing succeeded.
-                    If 变量 = 0 Then : MsgBox("sign完成!") : Else : MsgBox("sign失败!", MsgBoxStyle.Information) : End If
+                    If exitCode = 0 Then : MsgBox("sign完成!") : Else : MsgBox("sign失败!", MsgBoxStyle.Information) : End If
                 Else : MsgBox("密码未填写!", MsgBoxStyle.Information) : End If
 
 
             Else
-                Using 进程 = Process.Start(New ProcessStartInfo(TextBox_signsis_exe.Text, """" & TextBox_unsigned.Text & """ """ & TextBox_save.Text & """ """ & TextBox_cer.Text & """ """ & TextBox_key.Text & """") With {.UseShellExecute = False})
-                    进程.WaitForExit() : 变量 = 进程.ExitCode
+                Using signsis = Process.Start(New ProcessStartInfo(TextBox_signsis_exe.Text, """" & TextBox_unsigned.Text & """ """ & TextBox_save.Text & """ """ & TextBox_cer.Text & """ """ & TextBox_key.Text & """") With {.UseShellExecute = False})
+                    signsis.WaitForExit() : exitCode = signsis.ExitCode
                 End Using
-                If 变量 = 0 Then : MsgBox("sign完成!") : Else : MsgBox("sign失败!", MsgBoxStyle.Information) : End If
+                If exitCode = 0 Then : MsgBox("sign完成!") : Else : MsgBox("sign失败!", MsgBoxStyle.Information) : End If
             End If
 
         Else : MsgBox("填写不完整!", MsgBoxStyle.Information)
