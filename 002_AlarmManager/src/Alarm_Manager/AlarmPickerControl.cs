@@ -21,8 +21,8 @@ namespace Alarm_Manager
 		/// Must be set before Up or Down is pressed, since those keys call straight into it.
 		/// </summary>
 		public MainForm main;
-		Bitmap zang1;
-		Bitmap zang2;
+		Bitmap checked_image;
+		Bitmap unchecked_image;
 
 		public AlarmPickerControl(DateTime value)
 		{
@@ -31,10 +31,10 @@ namespace Alarm_Manager
 			this.KeyDown +=new KeyEventHandler(AlarmPickerControl_KeyDown);
 			this.GotFocus +=new EventHandler(AlarmPickerControl_GotFocus);
 			this.LostFocus +=new EventHandler(AlarmPickerControl_LostFocus);
-			// Both images are resources embedded in the assembly; zang1 is drawn when Checked is
-			// true, and zang2 otherwise.
-			zang1 = new Bitmap(Assembly.GetExecutingAssembly().GetManifestResourceStream("Alarm_Manager.zang1.bmp"));
-			zang2 = new Bitmap(Assembly.GetExecutingAssembly().GetManifestResourceStream("Alarm_Manager.zang2.bmp"));
+			// Both images are resources embedded in the assembly; checked_image is drawn when Checked
+			// is true, and unchecked_image otherwise.
+			checked_image = new Bitmap(Assembly.GetExecutingAssembly().GetManifestResourceStream("Alarm_Manager.zang1.bmp"));
+			unchecked_image = new Bitmap(Assembly.GetExecutingAssembly().GetManifestResourceStream("Alarm_Manager.zang2.bmp"));
 
 			this.Value = value;
 
@@ -66,9 +66,9 @@ namespace Alarm_Manager
 
 		private void AlarmPickerControl_KeyDown(object sender, KeyEventArgs e)
 		{
-			// Keys the switch does not handle leave this at 1, so a digit keeps last_focus and can
+			// Keys the switch does not handle set this to 1, so a digit keeps last_focus and can
 			// pair with the previous digit.
-			int re_seed = 0;
+			int other_key = 0;
 			switch(e.KeyCode)
 			{
 				case Keys.Enter:
@@ -107,17 +107,16 @@ namespace Alarm_Manager
 					this.main.MainForm_KeyDown(this, e);
 					break;
 				default:
-					re_seed = 1;
+					other_key = 1;
 					break;
 			}
 
-			if (re_seed == 0)
+			if (other_key == 0)
 			{
 				last_focus = -1;
 			}
 
-			// 48 to 57 are the key values of the digits 0 to 9.
-			if (e.KeyValue >=48 && e.KeyValue <= 57)
+			if (e.KeyValue >= (int)Keys.D0 && e.KeyValue <= (int)Keys.D9)
 			{
 				string val; 
 				if (this.focus == 0)
@@ -135,7 +134,7 @@ namespace Alarm_Manager
 
 				// The digit is appended to the field's current value and only the last two
 				// characters are kept; hour 7 followed by key 2 gives 72.
-				string newchars = (e.KeyValue - 48).ToString();
+				string newchars = (e.KeyValue - (int)Keys.D0).ToString();
 				val += newchars;
 				if (val.Length>2)
 				{
@@ -289,13 +288,10 @@ namespace Alarm_Manager
 
 		private void AlarmPickerControl_Paint(object sender, System.Windows.Forms.PaintEventArgs e)
 		{				
-			Brush cyanbrush = new SolidBrush(this.BackColor);			
+			Brush backbrush = new SolidBrush(this.BackColor);			
 			Brush selectbrush = new SolidBrush(Color.Crimson);
-			Brush whitebrush = new SolidBrush(Color.White);
-			Brush blackbrush = new SolidBrush(Color.Black);
 			Brush forebrush = new SolidBrush(this.ForeColor);
 			Brush yellowbrush = new SolidBrush(Color.Yellow);
-			Pen forepen = new Pen(this.ForeColor);
 
 			int fs = (int)this.Font.Size;
 
@@ -313,20 +309,18 @@ namespace Alarm_Manager
 				add_margin = -2 + 15;
 			}
 
-			Rectangle backbtn_rectangle = new Rectangle(snooze_margin+10, add_margin + 4, fs, fs);
-			// The image is drawn at its own size from the top-left of this inner square, two
-			// pixels inside the outer one.
+			// The image is drawn at its own size from the top-left of this square.
 			Rectangle backbtn_rectangle_inside = new Rectangle(snooze_margin+10+2, add_margin + 4+2, fs-3, fs-3);
 			
-			e.Graphics.FillRectangle(this.Focused?selectbrush:cyanbrush, this.ClientRectangle);
+			e.Graphics.FillRectangle(this.Focused?selectbrush:backbrush, this.ClientRectangle);
 
             if (this.Checked)
             {
-                e.Graphics.DrawImage(zang1, backbtn_rectangle_inside.Left, backbtn_rectangle_inside.Top);       
+                e.Graphics.DrawImage(checked_image, backbtn_rectangle_inside.Left, backbtn_rectangle_inside.Top);       
             }
             else
             {
-                e.Graphics.DrawImage(zang2, backbtn_rectangle_inside.Left, backbtn_rectangle_inside.Top);       
+                e.Graphics.DrawImage(unchecked_image, backbtn_rectangle_inside.Left, backbtn_rectangle_inside.Top);       
 
             }
 			
@@ -335,15 +329,14 @@ namespace Alarm_Manager
 			// The hour starts 2.5 font sizes right of the margin, clear of the image; with size 16
 			// that is 30 + 40 = 70 pixels.
 			pos[0] = (int)(snooze_margin + (2.5 * fs));
-			e.Graphics.DrawString(DD(this.Value.Hour.ToString()), this.Font,(myfocus==0)?yellowbrush:forebrush, pos[0],  (int)top_margin);
+			e.Graphics.DrawString(DD(this.Value.Hour.ToString()), this.Font,(myfocus==0)?yellowbrush:forebrush, pos[0],  top_margin);
 			// Each later field is placed by measuring a sample string with a trailing dot, which
 			// leaves a small gap after the previous text.
 			pos[1] = (int)(pos[0] + e.Graphics.MeasureString("44.",this.Font).Width);
-			e.Graphics.DrawString(":", this.Font, forebrush, pos[1],  (int)top_margin );
+			e.Graphics.DrawString(":", this.Font, forebrush, pos[1],  top_margin );
 			pos[2] = (int)(pos[1] + e.Graphics.MeasureString(":.",this.Font).Width);
-			e.Graphics.DrawString(DD(this.Value.Minute.ToString()), this.Font,(myfocus==1)?yellowbrush:forebrush, pos[2],  (int)top_margin);
-			cyanbrush.Dispose(); selectbrush.Dispose(); whitebrush.Dispose(); blackbrush.Dispose();
-			forebrush.Dispose(); yellowbrush.Dispose(); forepen.Dispose();
+			e.Graphics.DrawString(DD(this.Value.Minute.ToString()), this.Font,(myfocus==1)?yellowbrush:forebrush, pos[2],  top_margin);
+			backbrush.Dispose(); selectbrush.Dispose(); forebrush.Dispose(); yellowbrush.Dispose();
 		}
 	}
 }
