@@ -1,5 +1,5 @@
 /*
- * Runs a four-slot alarm screen. Main starts the form, and Form1_Load builds the pickers, lays
+ * Runs a four-slot alarm screen. Main starts the form, and MainForm_Load builds the pickers, lays
  * them out, loads the saved alarms and then works out the next alarm. Every picker change goes
  * through CheckNextAlarm, which picks the next enabled time, asks the device to launch this
  * executable at that time, updates the labels and rewrites the settings file. Loading and saving
@@ -23,7 +23,7 @@ namespace Alarm_Manager
 	public class MainForm : System.Windows.Forms.Form
 	{
 		/// <summary>
-		/// The four alarm slots are created in Form1_Load, not in InitializeComponent, so they are
+		/// The four alarm slots are created in MainForm_Load, not in InitializeComponent, so they are
 		/// null until the form loads.
 		/// </summary>
 		private Alarm_Manager.AlarmPickerControl alarm_time1;
@@ -57,7 +57,7 @@ namespace Alarm_Manager
 		private string args;
 
 		/// <summary>
-		/// True when the program was started with any command-line argument; Form1_Load checks it
+		/// True when the program was started with any command-line argument; MainForm_Load checks it
 		/// as its last step.
 		/// </summary>
 		private bool alarming = false;
@@ -237,14 +237,13 @@ namespace Alarm_Manager
 			this.Text = "Alarm Manager";
 			this.Resize += new System.EventHandler(this.MainForm_Resize);
 			this.KeyDown += new System.Windows.Forms.KeyEventHandler(this.MainForm_KeyDown_1);
-			this.Load += new System.EventHandler(this.Form1_Load);
+			this.Load += new System.EventHandler(this.MainForm_Load);
 
 		}
 #endregion
 
 		private void MainForm_Resize(object sender, System.EventArgs e)
 		{
-			int w = Width;
 		}
 
 
@@ -257,7 +256,7 @@ namespace Alarm_Manager
 			Application.Run(new MainForm(args.Length>0,(args.Length >0)? args[0]:""));			
 		}
 
-		private void Form1_Load(object sender, System.EventArgs e)
+		private void MainForm_Load(object sender, System.EventArgs e)
 		{
 			Next_Alarm.BackColor = SystemColors.InactiveCaption;
 			current_time.BackColor = SystemColors.InactiveCaption;
@@ -394,7 +393,7 @@ namespace Alarm_Manager
 			int oldest_control=-1;
 			string checked_alarms  = "";
 			Next_Alarm.Text = "-";
-			for (int i = 0; i < 4; i++)
+			for (int i = 0; i < controls.Count; i++)
 			{
 				if (((AlarmPickerControl)controls[i]).Checked)
 				{
@@ -495,24 +494,23 @@ namespace Alarm_Manager
 			FileStream fs = null;
 			try
 			{
-				string xml_path = RunningFolder();
-				fs = new FileStream(xml_path + @"alarms.cfg",FileMode.Create,FileAccess.Write);
-				BinaryWriter br = new BinaryWriter(fs);
+				fs = new FileStream(RunningFolder() + @"alarms.cfg",FileMode.Create,FileAccess.Write);
+				BinaryWriter bw = new BinaryWriter(fs);
 				// The field order is the file format: version, four enabled flags, four tick
 				// counts, snooze minutes and repeat count as 16-bit values, then the tone path.
 				// ReadAlarms must read them back in exactly this order and width.
-				br.Write(app_version);
-				br.Write(alarm_time1.Checked);
-				br.Write(alarm_time2.Checked);
-				br.Write(alarm_time3.Checked);
-				br.Write(alarm_time4.Checked);
-				br.Write(alarm_time1.Value.Ticks);
-				br.Write(alarm_time2.Value.Ticks);
-				br.Write(alarm_time3.Value.Ticks);
-				br.Write(alarm_time4.Value.Ticks);
-				br.Write(snooze_minutes);
-				br.Write(repeat_times);
-				br.Write(AudioFile);
+				bw.Write(app_version);
+				bw.Write(alarm_time1.Checked);
+				bw.Write(alarm_time2.Checked);
+				bw.Write(alarm_time3.Checked);
+				bw.Write(alarm_time4.Checked);
+				bw.Write(alarm_time1.Value.Ticks);
+				bw.Write(alarm_time2.Value.Ticks);
+				bw.Write(alarm_time3.Value.Ticks);
+				bw.Write(alarm_time4.Value.Ticks);
+				bw.Write(snooze_minutes);
+				bw.Write(repeat_times);
+				bw.Write(AudioFile);
 			}
 			catch (Exception ex)
 			{
@@ -542,7 +540,7 @@ namespace Alarm_Manager
 				fs = new FileStream(RunningFolder() + @"alarms.cfg", FileMode.Open);
 				BinaryReader br = new BinaryReader(fs);
 				// A mismatch throws into the empty catch, so the pickers keep the values set in
-				// Form1_Load.
+				// MainForm_Load.
 				if (br.ReadDouble() != app_version)
 				{
 					throw new Exception("invalid version");
