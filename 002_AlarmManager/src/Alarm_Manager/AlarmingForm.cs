@@ -113,7 +113,7 @@ namespace Alarm_Manager
 		/// <summary>
 		/// The backlight request made on load, released when the screen closes.
 		/// </summary>
-		private IntPtr hResult;
+		private IntPtr backlight_request;
 
 		public AlarmingForm()
 		{
@@ -207,9 +207,8 @@ namespace Alarm_Manager
 		/// </summary>
 		private void Play(bool loop)
 		{
-			string cmd_line = System.Reflection.Assembly.GetCallingAssembly().GetModules()[0].FullyQualifiedName.ToUpper();
 			string file = MainForm.AudioFile;
-			Velbevo_SoundPlayer.PlaySound(file, (IntPtr)0, Velbevo_SoundPlayer.SoundFlags.Async | Velbevo_SoundPlayer.SoundFlags.FileName | (loop ? Velbevo_SoundPlayer.SoundFlags.Loop : 0));
+			Velbevo_SoundPlayer.PlaySound(file, IntPtr.Zero, Velbevo_SoundPlayer.SoundFlags.Async | Velbevo_SoundPlayer.SoundFlags.FileName | (loop ? Velbevo_SoundPlayer.SoundFlags.Loop : 0));
 		}
 
 		private void AlarmingForm_Load(object sender, System.EventArgs e)
@@ -226,7 +225,7 @@ namespace Alarm_Manager
             string sDevice = "BKL1:";           //backlight device
             // Asks the power manager to hold the backlight device at full power (state 0) while
             // the alarm is showing.
-            hResult = SetPowerRequirement(sDevice, 0, 0x00000001, IntPtr.Zero, 0);
+            backlight_request = SetPowerRequirement(sDevice, 0, 0x00000001, IntPtr.Zero, 0);
 
 			// With no snooze length the countdown is hidden, and neither the timer nor the tone is
 			// started.
@@ -248,7 +247,7 @@ namespace Alarm_Manager
 
 		protected override void OnClosed(EventArgs e)
 		{
-			ReleasePowerRequirement(hResult);
+			ReleasePowerRequirement(backlight_request);
 			base.OnClosed(e);
 		}
 

@@ -127,7 +127,7 @@ namespace Alarm_Manager
 			string file="\\Windows\\" + this.tones.Items[this.tones.SelectedIndices[0]].Text;
 			// Plays once and asynchronously, so the list stays usable, and a later play replaces
 			// this one.
-			Velbevo_SoundPlayer.PlaySound(file, (IntPtr)0, Velbevo_SoundPlayer.SoundFlags.Async | Velbevo_SoundPlayer.SoundFlags.FileName);
+			Velbevo_SoundPlayer.PlaySound(file, IntPtr.Zero, Velbevo_SoundPlayer.SoundFlags.Async | Velbevo_SoundPlayer.SoundFlags.FileName);
 		}
 
 		private void ListTones_KeyDown(object sender, System.Windows.Forms.KeyEventArgs e)
