@@ -217,17 +217,17 @@ namespace GenialSiS
                     if (opensigned)
                     {
                         {
-                            var withBlock = MyProject.Forms.Form1.WebBrowser4.Document.Forms[0];
-                            withBlock.All["captcha"].InnerText = TextBox1.Text;
-                            withBlock.InvokeMember("Submit");
+                            var pageForm = MyProject.Forms.Form1.WebBrowser4.Document.Forms[0];
+                            pageForm.All["captcha"].InnerText = TextBox1.Text;
+                            pageForm.InvokeMember("Submit");
                         }
                     }
                     else
                     {
                         {
-                            var withBlock1 = MyProject.Forms.Form1.WebBrowser1.Document.Forms[1];
-                            withBlock1.All["captchaRequest"].InnerText = TextBox1.Text;
-                            withBlock1.InvokeMember("Submit");
+                            var pageForm = MyProject.Forms.Form1.WebBrowser1.Document.Forms[1];
+                            pageForm.All["captchaRequest"].InnerText = TextBox1.Text;
+                            pageForm.InvokeMember("Submit");
                             MyProject.Forms.Form1.statox.Text = Conversions.ToString(MyProject.Forms.Form1.lang("attendicap"));
                             MyProject.Forms.Form1.Timer2.Start();
                         }
@@ -258,17 +258,17 @@ namespace GenialSiS
                             if (opensigned)
                             {
                                 {
-                                    var withBlock = MyProject.Forms.Form1.WebBrowser4.Document.Forms[0];
-                                    withBlock.All["captcha"].InnerText = TextBox1.Text;
-                                    withBlock.InvokeMember("Submit");
+                                    var pageForm = MyProject.Forms.Form1.WebBrowser4.Document.Forms[0];
+                                    pageForm.All["captcha"].InnerText = TextBox1.Text;
+                                    pageForm.InvokeMember("Submit");
                                 }
                             }
                             else
                             {
                                 {
-                                    var withBlock1 = MyProject.Forms.Form1.WebBrowser1.Document.Forms[1];
-                                    withBlock1.All["captchaRequest"].InnerText = TextBox1.Text;
-                                    withBlock1.InvokeMember("Submit");
+                                    var pageForm = MyProject.Forms.Form1.WebBrowser1.Document.Forms[1];
+                                    pageForm.All["captchaRequest"].InnerText = TextBox1.Text;
+                                    pageForm.InvokeMember("Submit");
                                     MyProject.Forms.Form1.statox.Text = Conversions.ToString(MyProject.Forms.Form1.lang("attendicap"));
                                     MyProject.Forms.Form1.Timer2.Start();
                                 }
