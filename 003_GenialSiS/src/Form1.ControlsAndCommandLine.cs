@@ -631,7 +631,7 @@ namespace GenialSiS
 			
 			percorso = "";
 			StreamReader stream;
-			StreamReader CMD_Work;
+			StreamReader myErrorReader;
 			StreamWriter myStreamWriter;
 			StreamReader myStreamReader;
 			int c;
@@ -640,11 +640,11 @@ namespace GenialSiS
 
 			
 			if (! File.Exists(exefolder + "signsis.exe")) {
-				Interaction.MsgBox(RuntimeHelpers.GetObjectValue(lang("signsisexe")), MsgBoxStyle.Critical);
+				Interaction.MsgBox(lang("signsisexe"), MsgBoxStyle.Critical);
 			} else if (! File.Exists(exefolder + keyperc)) {
-				Interaction.MsgBox(RuntimeHelpers.GetObjectValue(lang("keyfile")), MsgBoxStyle.Critical);
+				Interaction.MsgBox(lang("keyfile"), MsgBoxStyle.Critical);
 			} else if (! File.Exists(exefolder + cerperc)) {
-				Interaction.MsgBox(RuntimeHelpers.GetObjectValue(lang("cerfile")), MsgBoxStyle.Critical);
+				Interaction.MsgBox(lang("cerfile"), MsgBoxStyle.Critical);
 			} else {
 				try {
 					if (File.Exists(exefolder + chiaveper)) {
@@ -665,14 +665,14 @@ namespace GenialSiS
 				myProcess.StartInfo.WorkingDirectory = exefolder;
 				
 				//verifichiamo se si tratta di un file .sis oppure sisx
-				countarray = nomefile.ToString().Split('\\', '/').Length - 1;
+				countarray = nomefile.Split('\\', '/').Length - 1;
 				
-				variisis = nomefile.ToString().Split('\\', '/');
+				variisis = nomefile.Split('\\', '/');
 				
-				if (Regex.Match(variisis[countarray].ToString(), "(\\.sis|\\.sisx)", RegexOptions.IgnoreCase).Success) {
-					partisis = Regex.Split(variisis[countarray].ToString(), "(\\.sisx|\\.sis)", RegexOptions.IgnoreCase);
+				if (Regex.Match(variisis[countarray], "(\\.sis|\\.sisx)", RegexOptions.IgnoreCase).Success) {
+					partisis = Regex.Split(variisis[countarray], "(\\.sisx|\\.sis)", RegexOptions.IgnoreCase);
 					
-					estensione = partisis[1].ToString();
+					estensione = partisis[1];
 					
 					nomeesis = partisis[0];
 				} else {
@@ -681,8 +681,8 @@ namespace GenialSiS
 				}
 				
 				//Is the SIS file present.
-				if (! File.Exists(nomefile.ToString())) {
-					Interaction.MsgBox(RuntimeHelpers.GetObjectValue(Microsoft.VisualBasic.CompilerServices.Operators.ConcatenateObject(Microsoft.VisualBasic.CompilerServices.Operators.ConcatenateObject(Microsoft.VisualBasic.CompilerServices.Operators.ConcatenateObject(Microsoft.VisualBasic.CompilerServices.Operators.ConcatenateObject(Microsoft.VisualBasic.CompilerServices.Operators.ConcatenateObject(lang("thefile"), " "), nomeesis), estensione), " "), lang("doesnotexists"))), MsgBoxStyle.OkOnly);
+				if (! File.Exists(nomefile)) {
+					Interaction.MsgBox(lang("thefile") + " " + nomeesis + estensione + " " + lang("doesnotexists"), MsgBoxStyle.OkOnly);
 				} else {
 					//verifichiamo se il file è già firmato e lo sistemiamo per bene
 					if (nomeesis.Contains("unsigned")) {
@@ -704,32 +704,32 @@ namespace GenialSiS
 					}
 					
 					//path and sistx file
-					variisis = nomefile.ToString().Split('\\', '/');
+					variisis = nomefile.Split('\\', '/');
 					
 					//recompose path
 					percorso = "";
 					
 					for (c = 0; c <= countarray - 1; c++) {
-						percorso += variisis[c].ToString() + "\\";
+						percorso += variisis[c] + "\\";
 					}
 					
 					percorso = percorso + nomeesis + estensione;
 					
-					myProcess.StartInfo.Arguments = "-o -s -v \"" + nomefile.ToString() + "\" " + "\"" + percorso + "\" " + "\"" + cerperc + "\" " + "\"" + keyperc + "\"" + chiaveinser;
+					myProcess.StartInfo.Arguments = "-o -s -v \"" + nomefile + "\" " + "\"" + percorso + "\" " + "\"" + cerperc + "\" " + "\"" + keyperc + "\"" + chiaveinser;
 					try {
 						myProcess.Start();
 					} catch (Exception) {
-						Interaction.MsgBox(RuntimeHelpers.GetObjectValue(lang("processerror")), MsgBoxStyle.OkOnly);
+						Interaction.MsgBox(lang("processerror"), MsgBoxStyle.OkOnly);
 						return;
 					}
 					
 					myStreamWriter = myProcess.StandardInput;
 					myStreamWriter.AutoFlush = true;
 					myStreamReader = myProcess.StandardOutput;
-					CMD_Work = myProcess.StandardError;
+					myErrorReader = myProcess.StandardError;
 					myStreamWriter.Close();
 					
-					var avvisi = CMD_Work.ReadToEndAsync();
+					var avvisi = myErrorReader.ReadToEndAsync();
 					risposta = myStreamReader.ReadToEnd();
 					avvisivarii = avvisi.Result;
 					
@@ -738,30 +738,30 @@ namespace GenialSiS
 					}
 					
 					myStreamReader.Close();
-					CMD_Work.Close();
+					myErrorReader.Close();
 					myProcess.Close();
 					
 					if (risposta.Contains("file I/O fault")) {
-						Interaction.MsgBox(RuntimeHelpers.GetObjectValue(lang("errcertifing")), MsgBoxStyle.OkOnly);
+						Interaction.MsgBox(lang("errcertifing"), MsgBoxStyle.OkOnly);
 						errore = true;
 					} else if (risposta.Contains("is not a SIS file")) {
-						Interaction.MsgBox(RuntimeHelpers.GetObjectValue(lang("isnotsis")), MsgBoxStyle.OkOnly);
+						Interaction.MsgBox(lang("isnotsis"), MsgBoxStyle.OkOnly);
 						errore = true;
 					} else if (risposta.Contains("Could not verify signature with known algorithm")) {
-						Interaction.MsgBox(RuntimeHelpers.GetObjectValue(lang("signaterror")), MsgBoxStyle.OkOnly);
+						Interaction.MsgBox(lang("signaterror"), MsgBoxStyle.OkOnly);
 						errore = true;
 					} else if (risposta.Contains("bad password")) {
-						Interaction.MsgBox(RuntimeHelpers.GetObjectValue(lang("signaterror")), MsgBoxStyle.OkOnly);
+						Interaction.MsgBox(lang("signaterror"), MsgBoxStyle.OkOnly);
 						errore = true;
 					} else {
 						//all right
 						if (CheckBox2.Checked) {
 							//vogliamo eliminare il file originale?
 							if (! errore && File.Exists(percorso)) {
-								if (File.Exists(nomefile.ToString())) {
-									File.Delete(nomefile.ToString());
+								if (File.Exists(nomefile)) {
+									File.Delete(nomefile);
 								} else {
-									Interaction.MsgBox(RuntimeHelpers.GetObjectValue(Microsoft.VisualBasic.CompilerServices.Operators.ConcatenateObject(nomeesis + estensione + " :", lang("impoxel"))), MsgBoxStyle.OkOnly);
+									Interaction.MsgBox(nomeesis + estensione + " :" + lang("impoxel"), MsgBoxStyle.OkOnly);
 								}
 							}
 						}
