@@ -17,22 +17,20 @@ namespace GenialSiS
 
         private void Button3_Click(System.Object sender, System.EventArgs e)
         {
-            string[] modelli;
-            string chiave, sis1, scandir;
+            string[] parti;
+            string chiave, percorsofirmato, nomeoriginale;
             int i, j;
             string riga;
             StreamReader sr;
             string comando;
             int k;
-            Exception ex;
             string[] percorso;
-            string num, nomesis;
+            string estensione, nomesis;
             Process p;
             string output;
             StreamReader r;
             StreamWriter w;
             StreamReader sre;
-            Exception ex2;
             int c;
             bool errori = false;
 
@@ -43,7 +41,7 @@ namespace GenialSiS
             else
             {
                 chiave = "";
-                sis1 = "";
+                percorsofirmato = "";
                 if (ListBox1.Items.Count < 1)
                 {
                     Interaction.MsgBox(lang("selectafile"), MsgBoxStyle.Critical, null);
@@ -71,11 +69,8 @@ namespace GenialSiS
                             sr.Close();
                         }
                     }
-                    catch (Exception ex1)
+                    catch (Exception)
                     {
-                        ProjectData.SetProjectError(ex1);
-                        ex = ex1;
-                        ProjectData.ClearProjectError();
                     }
                     c = ListBox1.Items.Count - 1;
                     for (k = 0; k <= c; k++)
@@ -85,50 +80,50 @@ namespace GenialSiS
                         percorso = ListBox1.Items[k].ToString().Split('\\', '/');
 
                         j = percorso.Length - 1;
-                        modelli = ListBox1.Items[k].ToString().Split('\\', '/');
+                        parti = ListBox1.Items[k].ToString().Split('\\', '/');
 
 
-                        if (System.Text.RegularExpressions.Regex.Match(modelli[j].ToString(), @"(\.sis|\.sisx)", RegexOptions.IgnoreCase).Success == true)
+                        if (System.Text.RegularExpressions.Regex.Match(parti[j], @"(\.sis|\.sisx)", RegexOptions.IgnoreCase).Success == true)
                         { // e sis
-                            num = System.Text.RegularExpressions.Regex.Split(modelli[j].ToString(), @"(\.sisx|\.sis)", RegexOptions.IgnoreCase)[1];
-                            nomesis = System.Text.RegularExpressions.Regex.Split(modelli[j].ToString(), @"(\.sisx|\.sis)", RegexOptions.IgnoreCase)[0];
+                            estensione = System.Text.RegularExpressions.Regex.Split(parti[j], @"(\.sisx|\.sis)", RegexOptions.IgnoreCase)[1];
+                            nomesis = System.Text.RegularExpressions.Regex.Split(parti[j], @"(\.sisx|\.sis)", RegexOptions.IgnoreCase)[0];
                         }
                         else
                         { // non e sis
-                            nomesis = modelli[j].ToString();
-                            num = ".sis";
+                            nomesis = parti[j];
+                            estensione = ".sis";
                         }
 
                         if (!System.IO.File.Exists(ListBox1.Items[k].ToString()))
                         {
-                            Interaction.MsgBox(lang("thefile") + " " + nomesis + num + " " + lang("doesnotexists"), MsgBoxStyle.OkOnly, null);
+                            Interaction.MsgBox(lang("thefile") + " " + nomesis + estensione + " " + lang("doesnotexists"), MsgBoxStyle.OkOnly, null);
                             return;
                         }
 
-                        scandir = nomesis;
+                        nomeoriginale = nomesis;
 
                         if (nomesis.Contains("unsigned"))
                         {
                             if (CheckBox3.Checked)
-                                nomesis = ((string)(nomesis.Replace("unsigned", "signed") + "_" + profili.SelectedItem));
+                                nomesis = nomesis.Replace("unsigned", "signed") + "_" + profili.SelectedItem;
                         }
                         else
                         {
-                            nomesis = (string)(nomesis + "_signed" + "_" + profili.SelectedItem);
+                            nomesis = nomesis + "_signed" + "_" + profili.SelectedItem;
                         }
 
-                        sis1 = "";
+                        percorsofirmato = "";
                         for (i = 0; i <= j - 1; i++)
-                            sis1 = (string)(sis1 + modelli[i].ToString() + "\\");
-                        sis1 = (string)(sis1 + nomesis + num);
+                            percorsofirmato = percorsofirmato + parti[i] + "\\";
+                        percorsofirmato = percorsofirmato + nomesis + estensione;
 
                         if (CheckBox4.Checked)
                         {
-                            comando = "-o -s -v \"" + ListBox1.Items[k].ToString() + "\" \"" + nomesis + num + "\" \"" + exefolder + cerperc + "\" \"" + exefolder + keyperc + "\"" + chiave;
+                            comando = "-o -s -v \"" + ListBox1.Items[k].ToString() + "\" \"" + nomesis + estensione + "\" \"" + exefolder + cerperc + "\" \"" + exefolder + keyperc + "\"" + chiave;
                         }
                         else
                         {
-                            comando = "-o -s -v \"" + ListBox1.Items[k].ToString() + "\" \"" + sis1 + "\" \"" + exefolder + cerperc + "\" \"" + exefolder + keyperc + "\"" + chiave;
+                            comando = "-o -s -v \"" + ListBox1.Items[k].ToString() + "\" \"" + percorsofirmato + "\" \"" + exefolder + cerperc + "\" \"" + exefolder + keyperc + "\"" + chiave;
                         }
 
                         p = new Process();
@@ -145,12 +140,9 @@ namespace GenialSiS
                         {
                             p.Start();
                         }
-                        catch (Exception ex4)
+                        catch (Exception)
                         {
-                            ProjectData.SetProjectError(ex4);
-                            ex2 = ex4;
                             Interaction.MsgBox(lang("processerror"), MsgBoxStyle.OkOnly, null);
-                            ProjectData.ClearProjectError();
                             return;
                         }
                         w = p.StandardInput;
@@ -170,38 +162,38 @@ namespace GenialSiS
                         //  file I/O fault
                         if (output.Contains("file I/O fault"))
                         {
-                            Interaction.MsgBox(scandir + num + " :" + lang("errcertifing"), MsgBoxStyle.OkOnly, null);
+                            Interaction.MsgBox(nomeoriginale + estensione + " :" + lang("errcertifing"), MsgBoxStyle.OkOnly, null);
                             errore = true;
                         }
                         // is not a SIS file
                         if (output.Contains("is not a SIS file"))
                         {
-                            Interaction.MsgBox(scandir + num + " :" + lang("isnotsis"), MsgBoxStyle.OkOnly, null);
+                            Interaction.MsgBox(nomeoriginale + estensione + " :" + lang("isnotsis"), MsgBoxStyle.OkOnly, null);
                             errore = true;
                         }
 
                         // Could not verify signature with known algorithm
                         if (output.Contains("Could not verify signature with known algorithm"))
                         {
-                            Interaction.MsgBox(scandir + num + " :" + lang("signaterror"), MsgBoxStyle.OkOnly, null);
+                            Interaction.MsgBox(nomeoriginale + estensione + " :" + lang("signaterror"), MsgBoxStyle.OkOnly, null);
                             errore = true;
                         }
 
                         // bad password
                         if (output.Contains("bad password"))
                         {
-                            Interaction.MsgBox(scandir + num + " :" + lang("signaterror"), MsgBoxStyle.OkOnly, null);
+                            Interaction.MsgBox(nomeoriginale + estensione + " :" + lang("signaterror"), MsgBoxStyle.OkOnly, null);
                             errore = true;
                         }
 
                         if (output.Contains("error:"))
                         {
-                            Interaction.MsgBox(scandir + num + " :" + lang("generror") + " - N. 2", MsgBoxStyle.OkOnly, null);
+                            Interaction.MsgBox(nomeoriginale + estensione + " :" + lang("generror") + " - N. 2", MsgBoxStyle.OkOnly, null);
                             errore = true;
                         }
                         if (CheckBox4.Checked)
                         {
-                            if (!System.IO.File.Exists(exefolder + nomesis + num))
+                            if (!System.IO.File.Exists(exefolder + nomesis + estensione))
                             {
                                 Interaction.MsgBox(lang("generror"), MsgBoxStyle.OkOnly, null);
                                 errore = true;
@@ -209,7 +201,7 @@ namespace GenialSiS
                         }
                         else
                         {
-                            if (!System.IO.File.Exists(sis1))
+                            if (!System.IO.File.Exists(percorsofirmato))
                             {
                                 Interaction.MsgBox(lang("generror"), MsgBoxStyle.OkOnly, null);
                                 errore = true;
@@ -218,13 +210,13 @@ namespace GenialSiS
                         if (CheckBox2.Checked)
                         {
                             // signed in place (same name, same folder): the original is the signed file
-                            if (!errore && Path.GetFullPath(ListBox1.Items[k].ToString()) != Path.GetFullPath(CheckBox4.Checked ? exefolder + nomesis + num : sis1))
+                            if (!errore && Path.GetFullPath(ListBox1.Items[k].ToString()) != Path.GetFullPath(CheckBox4.Checked ? exefolder + nomesis + estensione : percorsofirmato))
                             {
                                 if (System.IO.File.Exists(ListBox1.Items[k].ToString()))
                                     System.IO.File.Delete(ListBox1.Items[k].ToString());
                                 else
                                 {
-                                    Interaction.MsgBox(scandir + num + " :" + lang("impoxel"), MsgBoxStyle.OkOnly, null);
+                                    Interaction.MsgBox(nomeoriginale + estensione + " :" + lang("impoxel"), MsgBoxStyle.OkOnly, null);
                                 }
                             }
                         }
@@ -248,7 +240,6 @@ namespace GenialSiS
         private void Button2_Click(System.Object sender, System.EventArgs e)
         {
             int i;
-            Exception ex;
             try
             {
                 OpenFileDialog1.Filter = "SIS/SISX (*.sis *.sisx)|*.sis;*.sisx|SIS (*.sis)|*.sis|SISX (*.sisx)|*.sisx|" + lang("tuttifile") + " (*.*)|*.*";
@@ -257,15 +248,12 @@ namespace GenialSiS
                 {
                     var loopTo = OpenFileDialog1.FileNames.Length - 1;
                     for (i = 0; i <= loopTo; i++)
-                        ListBox1.Items.Add(OpenFileDialog1.FileNames[i].ToString());
+                        ListBox1.Items.Add(OpenFileDialog1.FileNames[i]);
                 }
             }
-            catch (Exception ex1)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(ex1);
-                ex = ex1;
                 Interaction.MsgBox(lang("erropening"), MsgBoxStyle.OkOnly, null);
-                ProjectData.ClearProjectError();
             }
         }
 
@@ -275,7 +263,6 @@ namespace GenialSiS
             timer = 0;
             string keys;
             StreamReader sre;
-            Exception ex;
             if (TextBox2.Text.Trim().CompareTo("") == 0)
             {
                 Interaction.MsgBox(lang("userobb"), MsgBoxStyle.Information, null);
@@ -303,11 +290,8 @@ namespace GenialSiS
                     if (!keys.Contains(TextBox2.Text + "," + TextBox3.Text))
                         System.IO.File.AppendAllText(exefolder + "user.txt", TextBox2.Text + "," + TextBox3.Text + Environment.NewLine);
                 }
-                catch (Exception ex1)
+                catch (Exception)
                 {
-                    ProjectData.SetProjectError(ex1);
-                    ex = ex1;
-                    ProjectData.ClearProjectError();
                 }
                 // scrive in ini
                 INIAccess.INIWrite(sPath, "Personal", "user", TextBox2.Text);
@@ -331,7 +315,6 @@ namespace GenialSiS
         {
             string a;
             string b;
-            Exception ex, ex2;
             Random rnd;
 
 
@@ -353,11 +336,8 @@ namespace GenialSiS
                 {
                     System.IO.Directory.CreateDirectory(exefolder + "lang\\");
                 }
-                catch (Exception ex1)
+                catch (Exception)
                 {
-                    ProjectData.SetProjectError(ex1);
-                    ex = ex1;
-                    ProjectData.ClearProjectError();
                 }
             }
             a = INIAccess.INIRead(sPath, "Language", "current").Trim();
@@ -401,11 +381,8 @@ namespace GenialSiS
                     if (System.IO.File.Exists("chiave.txt"))
                         System.IO.File.Move("chiave.txt", exefolder + "profiles\\default\\chiave.txt");
                 }
-                catch (Exception exm)
+                catch (Exception)
                 {
-                    ProjectData.SetProjectError(exm);
-                    ex2 = exm;
-                    ProjectData.ClearProjectError();
                 }
 
                 // caricamento spunte
