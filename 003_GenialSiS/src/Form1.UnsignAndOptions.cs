@@ -37,7 +37,7 @@ namespace GenialSiS
 				return;
 			}
 			
-			if (Interaction.MsgBox(Conversions.ToString(lang("deletesure")) + Conversions.ToString('\r') + Conversions.ToString(lang("areyousure")), MsgBoxStyle.YesNo, null) == MsgBoxResult.No)
+			if (Interaction.MsgBox(lang("deletesure") + "\r" + lang("areyousure"), MsgBoxStyle.YesNo, null) == MsgBoxResult.No)
 			{
 				return;
 			}
@@ -77,11 +77,8 @@ namespace GenialSiS
 				}
 				
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{
-				ProjectData.SetProjectError(ex);
-				Exception readError = ex;
-				ProjectData.ClearProjectError();
 			}
 			
 			
@@ -102,12 +99,9 @@ namespace GenialSiS
 				{
 					process.Start();
 				}
-				catch (Exception ex)
+				catch (Exception)
 				{
-					ProjectData.SetProjectError(ex);
-					Exception startError = ex;
 					Interaction.MsgBox(lang("processerror"), MsgBoxStyle.OkOnly, null);
-					ProjectData.ClearProjectError();
 					return;
 				}
 				
@@ -135,7 +129,7 @@ namespace GenialSiS
 				
 				if (!File.Exists(ListBox1.Items[index].ToString()))
 				{
-					Interaction.MsgBox(Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(lang("thefile"), Conversions.ToString(' ')), fileName), extension), Conversions.ToString(' ')), lang("doesnotexists"))), MsgBoxStyle.OkOnly, null);
+					Interaction.MsgBox(lang("thefile") + " " + fileName + extension + " " + lang("doesnotexists"), MsgBoxStyle.OkOnly, null);
 					inputWriter.Close();
 					process.Close();
 					return;
@@ -197,19 +191,19 @@ namespace GenialSiS
 				
 				if (output.Contains("file I/O fault"))
 				{
-					Interaction.MsgBox(Conversions.ToString(Operators.ConcatenateObject(originalName + extension + " :", lang("errdecert"))), MsgBoxStyle.OkOnly, null);
+					Interaction.MsgBox(originalName + extension + " :" + lang("errdecert"), MsgBoxStyle.OkOnly, null);
 					errore = true;
 				}
 				
 				if (output.Contains("is not a SIS file"))
 				{
-					Interaction.MsgBox(Conversions.ToString(Operators.ConcatenateObject(originalName + extension + " :", lang("errdecertnotsis"))), MsgBoxStyle.OkOnly, null);
+					Interaction.MsgBox(originalName + extension + " :" + lang("errdecertnotsis"), MsgBoxStyle.OkOnly, null);
 					errore = true;
 				}
 				
 				if (output.Contains("not signed"))
 				{
-					Interaction.MsgBox(Conversions.ToString(Operators.ConcatenateObject(originalName + extension + " :", lang("alsigned"))), MsgBoxStyle.OkOnly, null);
+					Interaction.MsgBox(originalName + extension + " :" + lang("alsigned"), MsgBoxStyle.OkOnly, null);
 					errore = true;
 				}
 				
@@ -243,7 +237,7 @@ namespace GenialSiS
 						}
 						else
 						{
-							Interaction.MsgBox(Conversions.ToString(Operators.ConcatenateObject(originalName + extension + " :", lang("impoxel"))), MsgBoxStyle.OkOnly, null);
+							Interaction.MsgBox(originalName + extension + " :" + lang("impoxel"), MsgBoxStyle.OkOnly, null);
 						}
 						
 					}
@@ -303,7 +297,7 @@ namespace GenialSiS
 			}
 			
 			
-			menuName = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(lang("certwith"), " ("), profili.SelectedItem), ")"));
+			menuName = lang("certwith") + " (" + profili.SelectedItem + ")";
 			
 			keyPath = @".sis\shell\" + menuName + @"\command";
 			objReg.DeleteSubKey(objReg.HkeyClassesRoot, keyPath);
@@ -386,7 +380,7 @@ namespace GenialSiS
 			}
 			
 			
-			menuName = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(lang("certwith"), " ("), profili.SelectedItem), ")"));
+			menuName = lang("certwith") + " (" + profili.SelectedItem + ")";
 			
 			keyPath = @"*\shell";
 			objReg.CreateSubKey(objReg.HkeyClassesRoot, keyPath);
@@ -394,7 +388,7 @@ namespace GenialSiS
 			objReg.CreateSubKey(objReg.HkeyClassesRoot, keyPath);
 			keyPath = @"*\shell\" + menuName + @"\command";
 			objReg.CreateSubKey(objReg.HkeyClassesRoot, keyPath);
-			objReg.WriteValue(objReg.HkeyClassesRoot, keyPath, "", Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(Path.GetFullPath(Application.ExecutablePath) + " " + "\"%L\"" + " " + "\"", profili.SelectedItem), "\"")));
+			objReg.WriteValue(objReg.HkeyClassesRoot, keyPath, "", Path.GetFullPath(Application.ExecutablePath) + " " + "\"%L\"" + " " + "\"" + profili.SelectedItem + "\"");
 			
 			
 			Interaction.MsgBox(lang("completed"), MsgBoxStyle.Information, null);
@@ -402,8 +396,7 @@ namespace GenialSiS
 		
 		private void TrackBar1_Scroll_1(object sender, EventArgs e)
 		{
-			double opacity = TrackBar1.Value / 100d;
-			Opacity = opacity;
+			Opacity = TrackBar1.Value / 100d;
 			INIAccess.INIWrite(sPath, "Personal", "opa", Conversions.ToString(TrackBar1.Value));
 		}
 		
@@ -466,10 +459,8 @@ namespace GenialSiS
 				{
 					WebBrowser1.Document.Forms[1].InvokeMember("Submit");
 				}
-				catch (Exception ex)
+				catch (Exception)
 				{
-					ProjectData.SetProjectError(ex);
-					ProjectData.ClearProjectError();
 				}
 				
 				
@@ -510,12 +501,9 @@ namespace GenialSiS
 				INIAccess.INIWrite(sPath, "Personal", "user", TextBox2.Text);
 				INIAccess.INIWrite(sPath, "Personal", "pass", TextBox3.Text);
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{
-				ProjectData.SetProjectError(ex);
-				Exception error = ex;
 				Interaction.MsgBox(lang("generror"), MsgBoxStyle.OkOnly, null);
-				ProjectData.ClearProjectError();
 			}
 			
 		}
@@ -534,11 +522,8 @@ namespace GenialSiS
 				}
 				
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{
-				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				ProjectData.ClearProjectError();
 			}
 			
 			
@@ -554,29 +539,22 @@ namespace GenialSiS
 						line = reader.ReadLine();
 						if (Operators.CompareString(line.Trim(), "", false) != 0)
 						{
-							var items = userlist.Items;
 							object user = line.Split(',');
-							items.Add(Operators.ConcatenateObject(Operators.ConcatenateObject(NewLateBinding.LateIndexGet(user, new object[] {0}, null), ","), NewLateBinding.LateIndexGet(user, new object[] {1}, null)));
+							userlist.Items.Add(Operators.ConcatenateObject(Operators.ConcatenateObject(NewLateBinding.LateIndexGet(user, new object[] {0}, null), ","), NewLateBinding.LateIndexGet(user, new object[] {1}, null)));
 						}
 						
 					} while (!(reader.Peek() == -1));
 				}
-				catch (Exception ex)
+				catch (Exception)
 				{
-					ProjectData.SetProjectError(ex);
-					Exception ex3 = ex;
-					ProjectData.ClearProjectError();
 				}
 				finally
 				{
 					reader.Close();
 				}
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{
-				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				ProjectData.ClearProjectError();
 			}
 			
 			try
@@ -584,11 +562,8 @@ namespace GenialSiS
 				string current = INIAccess.INIRead(sPath, "Personal", "user").Trim() + "," + INIAccess.INIRead(sPath, "Personal", "pass").Trim();
 				userlist.SelectedItem = current;
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{
-				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				ProjectData.ClearProjectError();
 			}
 			
 		}
@@ -621,12 +596,9 @@ namespace GenialSiS
 				FileSystem.Rename(exefolder + "temp.txt", exefolder + "user.txt");
 				
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{
-				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
 				Interaction.MsgBox(lang("generror"), MsgBoxStyle.OkOnly, null);
-				ProjectData.ClearProjectError();
 			}
 			
 			
@@ -657,11 +629,8 @@ namespace GenialSiS
 				INIAccess.INIWrite(sPath, "Personal", "pass", TextBox3.Text);
 				
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{
-				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				ProjectData.ClearProjectError();
 			}
 			
 			updateuser();
