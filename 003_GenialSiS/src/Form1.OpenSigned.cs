@@ -26,16 +26,13 @@ namespace GenialSiS
                 else
                 {
                     certificax = true;
+                    l = 0;
+                    a = ListBox2.Items.Count - 1;
+                    while (l <= a)
                     {
-                        var withBlock = WebBrowser4;
-                        l = 0;
-                        a = Conversions.ToInteger(ListBox2.Items.Count - 1);
-                        while (l <= a)
-                        {
-                            withBlock.Navigate(@"https://www.symbiansigned.com/app/page/public/openSignedOnline.do");
-                            stringaos = Conversions.ToString(ListBox2.Items[l]);
-                            l = l + 1;
-                        }
+                        WebBrowser4.Navigate(@"https://www.symbiansigned.com/app/page/public/openSignedOnline.do");
+                        stringaos = Conversions.ToString(ListBox2.Items[l]);
+                        l = l + 1;
                     }
                 }
             }
@@ -46,13 +43,13 @@ namespace GenialSiS
             int a;
             try
             {
-                OpenFileDialog1.Filter = Conversions.ToString(Conversions.ToString(Conversions.ToString("SIS/SISX (*.sis *.sisx)|*.sis;*.sisx|SIS (*.sis)|*.sis|SISX (*.sisx)|*.sisx|" + lang("tuttifile")) + @" (*.*)|*.*"));
+                OpenFileDialog1.Filter = "SIS/SISX (*.sis *.sisx)|*.sis;*.sisx|SIS (*.sis)|*.sis|SISX (*.sisx)|*.sisx|" + lang("tuttifile") + " (*.*)|*.*";
                 OpenFileDialog1.Multiselect = true;
                 if (OpenFileDialog1.ShowDialog() == DialogResult.OK)
                 {
                     var loopTo = OpenFileDialog1.FileNames.Length - 1;
                     for (a = 0; a <= loopTo; a++)
-                        ListBox2.Items.Add(OpenFileDialog1.FileNames[a].ToString());
+                        ListBox2.Items.Add(OpenFileDialog1.FileNames[a]);
                 }
             }
             catch (Exception ex)

@@ -137,7 +137,7 @@ namespace GenialSiS
                         } while (!(i > 3));
                         Activate();
 
-                        var percorsocsr = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(exefolder + "profiles\\", profilix.SelectedItem.ToString().Trim()), @"\genialcert.csr"));
+                        var percorsocsr = exefolder + "profiles\\" + profilix.SelectedItem.ToString().Trim() + @"\genialcert.csr";
 
                         SendKeys.Send(Regex.Replace(percorsocsr, @"[+^%~(){}\[\]]", "{$0}"));
                     }
@@ -169,7 +169,7 @@ namespace GenialSiS
                 {
                     ProgressBar1.Value = 98;
                     statox.Text = Conversions.ToString(lang("certdone"));
-                    if (Interaction.MsgBox(Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(lang("startd"), '\r'), exefolder), "profiles\\"), profilix.SelectedItem.ToString().Trim()), @"\")), MsgBoxStyle.OkOnly, null) == MsgBoxResult.Ok)
+                    if (Interaction.MsgBox(lang("startd") + "\r" + exefolder + "profiles\\" + profilix.SelectedItem.ToString().Trim() + @"\", MsgBoxStyle.OkOnly, null) == MsgBoxResult.Ok)
                     {
                         Array id_array = null;
 
@@ -197,7 +197,7 @@ namespace GenialSiS
 
                         try
                         {
-                            WebBrowser1.Navigate(Conversions.ToString(Operators.ConcatenateObject("https://www.symbiansigned.com/app/page/devcert/certdownload?status=1&cert_id=", RuntimeHelpers.GetObjectValue(id_array.GetValue(1)))));
+                            WebBrowser1.Navigate("https://www.symbiansigned.com/app/page/devcert/certdownload?status=1&cert_id=" + id_array.GetValue(1));
                         }
                         catch (Exception ex)
                         {
@@ -212,7 +212,7 @@ namespace GenialSiS
         private void Button5_Click(object sender, EventArgs e)
         {
             var rnd = new Random();
-            WebBrowser2.Navigate("http://www.maker.example/genialsis/ver.php?v=" + Conversions.ToString(My.MyProject.Application.Info.Version.Major) + "." + Conversions.ToString(My.MyProject.Application.Info.Version.Minor) + "&lang=" + currentlang.ToString() + "&rnd=" + Conversions.ToString(rnd.Next()));
+            WebBrowser2.Navigate("http://www.maker.example/genialsis/ver.php?v=" + Conversions.ToString(My.MyProject.Application.Info.Version.Major) + "." + Conversions.ToString(My.MyProject.Application.Info.Version.Minor) + "&lang=" + currentlang + "&rnd=" + Conversions.ToString(rnd.Next()));
         }
 
         private void WebBrowser2_DocumentCompleted(object sender, WebBrowserDocumentCompletedEventArgs e)
@@ -228,12 +228,12 @@ namespace GenialSiS
                     read_info = WebBrowser2.DocumentText.Split('|');
                     // Versione Attuale
                     localversion = new Version(Conversions.ToString(My.MyProject.Application.Info.Version.Major) + "." + Conversions.ToString(My.MyProject.Application.Info.Version.Minor));
-                    remoteversion = new Version(Conversions.ToString(RuntimeHelpers.GetObjectValue(NewLateBinding.LateIndexGet(read_info, new object[] { 0 }, null))));
+                    remoteversion = new Version(Conversions.ToString(NewLateBinding.LateIndexGet(read_info, new object[] { 0 }, null)));
                     if (remoteversion > localversion)
                     {
-                        var intro = Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(lang("haila"), " v"), My.MyProject.Application.Info.Version.Major), "."), My.MyProject.Application.Info.Version.Minor), " e "), lang("onlineis")), " v");
-                        var remote = Operators.ConcatenateObject(Operators.ConcatenateObject(intro, read_info.GetValue(0).ToString()), '\r');
-                        var message = Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(remote, read_info.GetValue(1).ToString()), '\r'), '\r'), lang("downloaditnow")), " http://www.maker.example "), lang("osu")), " http://www.forum.example");
+                        var intro = lang("haila") + " v" + My.MyProject.Application.Info.Version.Major + "." + My.MyProject.Application.Info.Version.Minor + " e " + lang("onlineis") + " v";
+                        var remote = intro + read_info.GetValue(0).ToString() + "\r";
+                        var message = remote + read_info.GetValue(1).ToString() + "\r" + "\r" + lang("downloaditnow") + " http://www.maker.example " + lang("osu") + " http://www.forum.example";
                         Interaction.MsgBox(message, MsgBoxStyle.OkOnly, null);
                     }
                     else if (!update)
@@ -287,7 +287,7 @@ namespace GenialSiS
         {
             try
             {
-                OpenFileDialog1.Filter = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject("KEY (*.key)|*.key|", lang("tuttifile")), " (*.*)|*.*"));
+                OpenFileDialog1.Filter = "KEY (*.key)|*.key|" + lang("tuttifile") + " (*.*)|*.*";
                 if (OpenFileDialog1.ShowDialog() == DialogResult.OK)
                     key.Text = OpenFileDialog1.FileName;
             }
@@ -301,7 +301,7 @@ namespace GenialSiS
         {
             try
             {
-                OpenFileDialog1.Filter = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject("CER (*.cer)|*.cer|", lang("tuttifile")), " (*.*)|*.*"));
+                OpenFileDialog1.Filter = "CER (*.cer)|*.cer|" + lang("tuttifile") + " (*.*)|*.*";
                 if (OpenFileDialog1.ShowDialog() == DialogResult.OK)
                     csr.Text = OpenFileDialog1.FileName;
             }
@@ -318,8 +318,7 @@ namespace GenialSiS
         private void Button9_Click_1(object sender, EventArgs e)
         {
             errore = false;
-            var profilo = "";
-            profilo = Interaction.InputBox(Conversions.ToString(lang("nomeprofilo")), "", "", -1, -1).Trim();
+            var profilo = Interaction.InputBox(Conversions.ToString(lang("nomeprofilo")), "", "", -1, -1).Trim();
             var random = new Random();
 
             if (Operators.CompareString(profilo, "", false) == 0)
@@ -356,8 +355,8 @@ namespace GenialSiS
 
             try
             {
-                if (File.Exists(csr.Text.ToString()))
-                    File.Copy(csr.Text.ToString(), (exefolder + "genialcert.cer"), true);
+                if (File.Exists(csr.Text))
+                    File.Copy(csr.Text, (exefolder + "genialcert.cer"), true);
                 else
                 {
                     errore = true;
@@ -372,8 +371,8 @@ namespace GenialSiS
 
             try
             {
-                if (File.Exists(key.Text.ToString()))
-                    File.Copy(key.Text.ToString(), (exefolder + "genialcert.key"), true);
+                if (File.Exists(key.Text))
+                    File.Copy(key.Text, (exefolder + "genialcert.key"), true);
                 else
                 {
                     errore = true;
@@ -390,7 +389,7 @@ namespace GenialSiS
             {
                 if (File.Exists((exefolder + "chiave.txt")))
                     File.Delete((exefolder + "chiave.txt"));
-                File.AppendAllText((exefolder + "chiave.txt"), pwdkey.Text.ToString().Trim());
+                File.AppendAllText((exefolder + "chiave.txt"), pwdkey.Text.Trim());
             }
             catch (Exception ex)
             {
@@ -412,7 +411,7 @@ namespace GenialSiS
 
             if (!errore)
                 Interaction.MsgBox(lang("importeseguita"), MsgBoxStyle.Information, null);
-            INIAccess.INIWrite(sPath, "Personal", "profile", Conversions.ToString(Operators.ConcatenateObject(profilo.Trim(), "")));
+            INIAccess.INIWrite(sPath, "Personal", "profile", profilo.Trim());
         }
 
         private void Label7_Click(object sender, EventArgs e)
